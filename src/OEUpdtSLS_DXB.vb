@@ -1,0 +1,256 @@
+Imports System.Data.OleDb
+Imports System.IO.StringWriter
+Imports System.Math
+Imports MySql.Data.MySqlClient
+
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class OEUpdtSLS_DXB
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' Because these are WithEvents, Handles clauses attach when the field is assigned. Assigning a
+    ''' different control to a field moves those handlers to the new control.
+    ''' </summary>
+    Friend WithEvents lblLine As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents txtMessage As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents linkvochno As System.Windows.Forms.TextBox
+    Friend WithEvents dcexist As System.Windows.Forms.Label
+    Friend WithEvents brancode As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents smsno As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents prtyname As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents telno As System.Windows.Forms.TextBox
+    Friend WithEvents address As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents pickQuote As System.Windows.Forms.Button
+    Friend WithEvents spercode As System.Windows.Forms.TextBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents tcommamnt As System.Windows.Forms.TextBox
+    Friend WithEvents txtquote As System.Windows.Forms.Label
+    Friend WithEvents h_squoteno As System.Windows.Forms.Button
+    Friend WithEvents squoteno As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents sperdesc As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents isCancel As System.Windows.Forms.Label
+    Friend WithEvents vochdate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents vochtype As System.Windows.Forms.TextBox
+    Friend WithEvents vochno As System.Windows.Forms.TextBox
+    Friend WithEvents h_corrcode As System.Windows.Forms.Button
+    Friend WithEvents corrcode As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents cmdNew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdEdt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdSav As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdRev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdDel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdFind As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdPrev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdNext As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdPrnt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdExt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents GeneralLedgerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CompanyProfileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtmaskname As System.Windows.Forms.Label
+    Friend WithEvents maskname As System.Windows.Forms.ComboBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents remarks As System.Windows.Forms.TextBox
+    Friend WithEvents cmdPrntPict As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents corrdesc As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents cmdCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents BAdd1 As System.Windows.Forms.Button
+    Friend WithEvents BDel1 As System.Windows.Forms.Button
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents tamtbcomm2 As System.Windows.Forms.TextBox
+    Friend WithEvents tamount As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents tstaxamnt As System.Windows.Forms.TextBox
+    Friend WithEvents tdiscamnt As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtpkngunit As System.Windows.Forms.Label
+    Friend WithEvents pkngunit As System.Windows.Forms.TextBox
+    Friend WithEvents txtwtpunit As System.Windows.Forms.Label
+    Friend WithEvents wtpunit As System.Windows.Forms.TextBox
+    Friend WithEvents txtpacksize As System.Windows.Forms.Label
+    Friend WithEvents packsize As System.Windows.Forms.TextBox
+    Friend WithEvents FindItems As System.Windows.Forms.DataGridView
+    Friend WithEvents stockqty As System.Windows.Forms.TextBox
+    Friend WithEvents txtstockqty As System.Windows.Forms.Label
+    Friend WithEvents locacode As System.Windows.Forms.TextBox
+    Friend WithEvents txtlocacode As System.Windows.Forms.Label
+    Friend WithEvents GridStock1 As System.Windows.Forms.DataGridView
+    Friend WithEvents itemdesc As System.Windows.Forms.TextBox
+    Friend WithEvents itemcode As System.Windows.Forms.TextBox
+    Friend WithEvents tcollamnt As System.Windows.Forms.TextBox
+    Friend WithEvents netbalance As System.Windows.Forms.TextBox
+    Friend WithEvents h_cardcode As System.Windows.Forms.Button
+    Friend WithEvents cardcode As System.Windows.Forms.TextBox
+    Friend WithEvents carddesc As System.Windows.Forms.TextBox
+    Friend WithEvents GNetAmnt2 As System.Windows.Forms.TextBox
+    Friend WithEvents cardchgs As System.Windows.Forms.TextBox
+    Friend WithEvents txtcardcode As System.Windows.Forms.Label
+    Friend WithEvents h_plumbcode As System.Windows.Forms.Button
+    Friend WithEvents plumbcode As System.Windows.Forms.TextBox
+    Friend WithEvents plumbdesc As System.Windows.Forms.TextBox
+    Friend WithEvents GNetAmnt1 As System.Windows.Forms.TextBox
+    Friend WithEvents plumbchgs As System.Windows.Forms.TextBox
+    Friend WithEvents txtplumbcode As System.Windows.Forms.Label
+    Friend WithEvents h_adjcode As System.Windows.Forms.Button
+    Friend WithEvents adjcode As System.Windows.Forms.TextBox
+    Friend WithEvents adjdesc As System.Windows.Forms.TextBox
+    Friend WithEvents InvcAmnt As System.Windows.Forms.TextBox
+    Friend WithEvents adjamnt As System.Windows.Forms.TextBox
+    Friend WithEvents txtadjcode As System.Windows.Forms.Label
+    Friend WithEvents h_cartcode As System.Windows.Forms.Button
+    Friend WithEvents cartcode As System.Windows.Forms.TextBox
+    Friend WithEvents cartdesc As System.Windows.Forms.TextBox
+    Friend WithEvents GNetAmnt As System.Windows.Forms.TextBox
+    Friend WithEvents cartamnt As System.Windows.Forms.TextBox
+    Friend WithEvents txtcartcode As System.Windows.Forms.Label
+    Friend WithEvents h_reference As System.Windows.Forms.Button
+    Friend WithEvents reference As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents cnicno As System.Windows.Forms.TextBox
+    Friend WithEvents ntnno As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents tqty As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents ntermsncond As System.Windows.Forms.TextBox
+    Friend WithEvents termsncond As System.Windows.Forms.RichTextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents ndocamnt As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents docamnt As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents commamnt2 As System.Windows.Forms.TextBox
+    Friend WithEvents commdesc2 As System.Windows.Forms.TextBox
+    Friend WithEvents h_commcode2 As System.Windows.Forms.Button
+    Friend WithEvents commcode2 As System.Windows.Forms.TextBox
+    Friend WithEvents txttcollamnt As System.Windows.Forms.Label
+    Friend WithEvents cmdColl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents vatno As System.Windows.Forms.TextBox
+
+    ''' <summary>
+    ''' VariantType is an enumeration, so these fields hold its integer-backed values rather than
+    ''' true variants. Each starts as VariantType.Empty (0) until something assigns it.
+    ''' </summary>
+    Private ActiInit As VariantType
+    Private CurRec As VariantType
+    Private AddMode As VariantType
+    Private misErrors As VariantType
+    Private mQuery As String
+    Private MaxCode As VariantType
+    Private CurrCode As VariantType
+    ''' <summary>
+    ''' mtranno starts at 0 until assigned.
+    ''' </summary>
+    Private mtranno As Integer
+    ''' <summary>
+    ''' dtFindHelpData is Nothing until a DataTable is assigned, so reading it earlier throws
+    ''' NullReferenceException.
+    ''' </summary>
+    Private dtFindHelpData As DataTable
+    Private mFindQuery As String
+    Private mFindCond As String
+    Private mErrMessage As String
+    ''' <summary>
+    ''' A Date field starts as Date.MinValue, not today, until it is assigned.
+    ''' </summary>
+    Private mCurrDate As Date
+    ''' <summary>
+    ''' These permission flags start as False and stay False until something sets them.
+    ''' </summary>
+    Private AlowAdd As Boolean
+    Private AlowEdt As Boolean
+    Private AlowDel As Boolean
+    Private AlowPrnt As Boolean
+    ''' <summary>
+    ''' smssetup1 starts as an empty string rather than Nothing, so string calls on it do not throw
+    ''' before it is loaded.
+    ''' </summary>
+    Private smssetup1 As String = ""
+    ''' <summary>
+    ''' The default location code is held as a Double starting at 0. Comparing it with text values
+    ''' needs an explicit conversion.
+    ''' </summary>
+    Private mlocacode_defa As Double = 0
+    ''' <summary>
+    ''' The BindingSource exists from construction, independent of InitializeComponent. Anything
+    ''' bound to it can be wired before the grids are filled.
+    ''' </summary>
+    Private BSItems As New BindingSource
+    Private AlowExport As Boolean
+    Private AlowEmail As Boolean
+    ''' <summary>
+    ''' The table name is fixed as "RptTable" at construction. Code that looks the table up by name
+    ''' sees that name, not a variable's name.
+    ''' </summary>
+    Private dtTable As New DataTable("RptTable")
+    ''' <summary>
+    ''' Dim at class level declares a Private field. Both edit counters start at 0.
+    ''' </summary>
+    Dim MEditSaleRate As Integer = 0
+    Dim MEditSaleDisc As Integer = 0
+
+    ''' <summary>
+    ''' InitializeComponent must run before any control field is read. Until it runs, every
+    ''' WithEvents field is Nothing and no Handles clause is attached.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Try/Finally makes MyBase.Dispose run even if disposing the component container throws,
+        ' so the base form's handle and resources are still released.
+        Try
+            ' components stays Nothing when no designer component needed a container. It is
+            ' touched only when disposing is True, because on the finalizer path other managed
+            ' objects may already be collected.
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,246 @@
+Imports System
+Imports System.Data
+Imports System.Math
+Imports System.Data.SqlClient
+Imports System.Drawing.Printing.PrinterSettings
+Imports System.Drawing.Printing
+Imports MySql.Data.MySqlClient
+Imports System.Net.Mail
+Imports iTextSharp.text.pdf
+Imports iTextSharp.text
+Imports System.Runtime.InteropServices
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class OEUpdtSLS_IXVOTIA
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' When disposing is False the call comes from the finalizer, so managed objects such
+            ' as the container must not be touched. components can be Nothing when the form holds
+            ' no non-visual components, hence the check.
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            ' The Finally makes sure base-class disposal always runs, even if disposing the
+            ' component container throws. That base disposal releases the window handle and child
+            ' controls.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' Friend WithEvents lets Handles clauses in the other part of this partial class attach to
+    ''' these controls. Assigning a new object to one of these fields moves its Handles-wired
+    ''' handlers to the new object and detaches them from the old one.
+    ''' </summary>
+    Friend WithEvents lblLine As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents txtMessage As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents linkvochno As System.Windows.Forms.TextBox
+    Friend WithEvents dcexist As System.Windows.Forms.Label
+    Friend WithEvents brancode As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents smsno As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents prtyname As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents telno As System.Windows.Forms.TextBox
+    Friend WithEvents address As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents pickQuote As System.Windows.Forms.Button
+    Friend WithEvents spercode As System.Windows.Forms.TextBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents tcommamnt As System.Windows.Forms.TextBox
+    Friend WithEvents txtquote As System.Windows.Forms.Label
+    Friend WithEvents h_squoteno As System.Windows.Forms.Button
+    Friend WithEvents squoteno As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents sperdesc As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents isCancel As System.Windows.Forms.Label
+    Friend WithEvents vochdate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents vochtype As System.Windows.Forms.TextBox
+    Friend WithEvents vochno As System.Windows.Forms.TextBox
+    Friend WithEvents h_corrcode As System.Windows.Forms.Button
+    Friend WithEvents corrcode As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents cmdNew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdEdt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdSav As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdRev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdDel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdFind As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdPrev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdNext As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdPrnt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdExt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents GeneralLedgerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CompanyProfileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmdSMS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents txtmaskname As System.Windows.Forms.Label
+    Friend WithEvents maskname As System.Windows.Forms.ComboBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents remarks As System.Windows.Forms.TextBox
+    Friend WithEvents cmdPrntPict As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents corrdesc As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents cmdCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents BAdd1 As System.Windows.Forms.Button
+    Friend WithEvents BDel1 As System.Windows.Forms.Button
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents tamtbcomm2 As System.Windows.Forms.TextBox
+    Friend WithEvents tamount As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents tstaxamnt As System.Windows.Forms.TextBox
+    Friend WithEvents tdiscamnt As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtpkngunit As System.Windows.Forms.Label
+    Friend WithEvents pkngunit As System.Windows.Forms.TextBox
+    Friend WithEvents txtwtpunit As System.Windows.Forms.Label
+    Friend WithEvents wtpunit As System.Windows.Forms.TextBox
+    Friend WithEvents txtpacksize As System.Windows.Forms.Label
+    Friend WithEvents packsize As System.Windows.Forms.TextBox
+    Friend WithEvents FindItems As System.Windows.Forms.DataGridView
+    Friend WithEvents stockqty As System.Windows.Forms.TextBox
+    Friend WithEvents txtstockqty As System.Windows.Forms.Label
+    Friend WithEvents locacode As System.Windows.Forms.TextBox
+    Friend WithEvents txtlocacode As System.Windows.Forms.Label
+    Friend WithEvents GridStock1 As System.Windows.Forms.DataGridView
+    Friend WithEvents itemdesc As System.Windows.Forms.TextBox
+    Friend WithEvents itemcode As System.Windows.Forms.TextBox
+    Friend WithEvents tcollamnt As System.Windows.Forms.TextBox
+    Friend WithEvents netbalance As System.Windows.Forms.TextBox
+    Friend WithEvents h_cardcode As System.Windows.Forms.Button
+    Friend WithEvents cardcode As System.Windows.Forms.TextBox
+    Friend WithEvents carddesc As System.Windows.Forms.TextBox
+    Friend WithEvents GNetAmnt2 As System.Windows.Forms.TextBox
+    Friend WithEvents cardchgs As System.Windows.Forms.TextBox
+    Friend WithEvents txtcardcode As System.Windows.Forms.Label
+    Friend WithEvents h_plumbcode As System.Windows.Forms.Button
+    Friend WithEvents plumbcode As System.Windows.Forms.TextBox
+    Friend WithEvents plumbdesc As System.Windows.Forms.TextBox
+    Friend WithEvents GNetAmnt1 As System.Windows.Forms.TextBox
+    Friend WithEvents plumbchgs As System.Windows.Forms.TextBox
+    Friend WithEvents txtplumbcode As System.Windows.Forms.Label
+    Friend WithEvents h_adjcode As System.Windows.Forms.Button
+    Friend WithEvents adjcode As System.Windows.Forms.TextBox
+    Friend WithEvents adjdesc As System.Windows.Forms.TextBox
+    Friend WithEvents InvcAmnt As System.Windows.Forms.TextBox
+    Friend WithEvents adjamnt As System.Windows.Forms.TextBox
+    Friend WithEvents txtadjcode As System.Windows.Forms.Label
+    Friend WithEvents h_cartcode As System.Windows.Forms.Button
+    Friend WithEvents cartcode As System.Windows.Forms.TextBox
+    Friend WithEvents cartdesc As System.Windows.Forms.TextBox
+    Friend WithEvents GNetAmnt As System.Windows.Forms.TextBox
+    Friend WithEvents cartamnt As System.Windows.Forms.TextBox
+    Friend WithEvents txtcartcode As System.Windows.Forms.Label
+    Friend WithEvents h_reference As System.Windows.Forms.Button
+    Friend WithEvents reference As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents cnicno As System.Windows.Forms.TextBox
+    Friend WithEvents ntnno As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents tqty As System.Windows.Forms.TextBox
+    Friend WithEvents cmdSwBranch As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents ndocamnt As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents docamnt As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents commamnt2 As System.Windows.Forms.TextBox
+    Friend WithEvents commdesc2 As System.Windows.Forms.TextBox
+    Friend WithEvents h_commcode2 As System.Windows.Forms.Button
+    Friend WithEvents commcode2 As System.Windows.Forms.TextBox
+    Friend WithEvents txttcollamnt As System.Windows.Forms.Label
+    Friend WithEvents cmdColl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents txtduedate As System.Windows.Forms.Label
+    Friend WithEvents creddays As System.Windows.Forms.TextBox
+    Friend WithEvents txtcreddays As System.Windows.Forms.Label
+    Friend WithEvents duedate As System.Windows.Forms.TextBox
+
+    Dim ActiInit As VariantType
+    Dim CurRec As VariantType
+    Dim AddMode, misErrors As VariantType
+    Dim mQuery As String
+    Dim MaxCode, CurrCode As VariantType
+    ''' <summary>
+    ''' This starts at 0 until assigned.
+    ''' </summary>
+    Dim mtranno As Integer
+    Private dtFindHelpData As DataTable
+    Private mFindQuery As String
+    Private mFindCond As String
+    Private mErrMessage As String
+    ''' <summary>
+    ''' Until assigned, this holds the default Date value (1 January of year 1), not the current
+    ''' date.
+    ''' </summary>
+    Private mCurrDate As Date
+    ''' <summary>
+    ''' Booleans start as False, so each of these permissions stays denied until it is set
+    ''' explicitly.
+    ''' </summary>
+    Private AlowAdd, AlowEdt, AlowDel, AlowPrnt As Boolean
+    Dim smssetup1 As String = ""
+    ''' <summary>
+    ''' This starts at 0 until assigned.
+    ''' </summary>
+    Dim mlocacode_defa As Double = 0
+    ''' <summary>
+    ''' Field initializers run before the constructor body, so this BindingSource already exists
+    ''' when InitializeComponent executes.
+    ''' </summary>
+    Dim BSItems As BindingSource = New BindingSource()
+    '**************printing****************
+    Private AlowExport, AlowEmail As Boolean
+    ''' <summary>
+    ''' This is also created at field initialization, so the report table exists, empty and named
+    ''' RptTable, before InitializeComponent or any load code runs.
+    ''' </summary>
+    Private dtTable As New DataTable("RptTable")
+    '**************************************
+    Dim Mfbrposid As String = ""
+
+    ''' <summary>
+    ''' InitializeComponent must run before any control on the form is touched. Until it does, every
+    ''' WithEvents control field above is Nothing, and handlers wired with Handles cannot fire.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+End Class

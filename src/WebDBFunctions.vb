@@ -1,0 +1,187 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Text
+
+''' <summary>
+''' Sends bodiless POST requests to the configured web service and returns either the reply text or
+''' a data table.
+''' </summary>
+Module WebDBFunctions
+
+
+    ''' <summary>
+    ''' Returns "" when no service is set, the exception message if the request stream cannot be
+    ''' opened, otherwise the reply body.
+    ''' </summary>
+    Function ExecSQLWeb(ByVal m_url) As String
+
+        Dim sss As String
+        Dim sPost As String
+        Dim postData As String
+        Dim iii As Integer
+        Dim webRequest As Net.HttpWebRequest
+
+        If Len(Trim$(sPref_webservice)) <= 0 Then Return ""
+
+        sDBFErr = 0
+        sDBFErrMsg = ""
+        postData = ""
+        ' For example, "svc", "app" and "run?id=5" give "svc/app/run?id=5".
+        postData = sPref_webservice & "/" & SWebProjPath & "/" & m_url
+
+
+        '  initialization
+        sss = ""
+        sPost = ""
+        iii = 0
+
+        'Encoding the post data should technically not be neccessary in this case but it's good practice.
+        sPost = System.Web.HttpUtility.UrlEncode($"TEST")
+        'Defining request to be used.
+        Dim postData2 As String = ""
+
+        Dim requestWriter As IO.StreamWriter = Nothing
+
+        'Defining use of proper method(POST), content-length(0) and content type.
+        '//This is important
+        webRequest = Net.HttpWebRequest.Create(postData)
+        'Setting method incase not defined above.
+        webRequest.Method = "POST"
+        'Setting content length
+        webRequest.ContentLength = Encoding.UTF8.GetByteCount(postData2)
+        'Setting content type.
+        webRequest.ContentType = "application/x-www-form-urlencoded"
+
+
+        sss = "Query Executed Successfully!"
+
+        Try
+            ' A failure here is counted in iii and returned as text instead of being thrown.
+            requestWriter = New IO.StreamWriter(webRequest.GetRequestStream)
+
+            requestWriter.Write(postData2)
+        Catch ex As Exception
+            iii = iii + 1
+            sss = ex.Message
+        End Try
+        ' Keeps the form responsive while the request is in flight.
+        Application.DoEvents()
+
+        ' Closing the writer ends the zero-length body before GetResponse is called.
+        If requestWriter IsNot Nothing Then requestWriter.Close()
+
+
+        'Sending Web Request.
+        If iii <= 0 Then
+
+            ' Get response  
+            Dim response As Net.HttpWebResponse = webRequest.GetResponse()
+            Using reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream())
+                'Reading completion from post request.
+                sss = reader.ReadToEnd()
+
+                reader.Close()
+            End Using
+
+        End If
+
+        Return sss
+
+    End Function
+
+
+    ''' <summary>
+    ''' Reads the reply as XML and returns its first table, or an empty table when no service is
+    ''' set.
+    ''' </summary>
+    Function GetDataWeb(ByVal m_url) As DataTable
+
+        Dim dTable As DataTable = New DataTable
+        Dim sPost As String
+        Dim reply As String
+        Dim repString As String
+        Dim requestWriter As IO.StreamWriter
+        Dim iii As Integer
+        Dim webRequest As Net.HttpWebRequest
+        Dim responseText As String
+        Dim postData As String
+        Dim dset As DataSet
+        Dim sr As System.IO.StringReader
+
+        If Len(Trim$(sPref_webservice)) <= 0 Then Return dTable
+
+        sDBFErr = 0
+        sDBFErrMsg = ""
+        postData = ""
+        postData = sPref_webservice & "/" & SWebProjPath & "/" & m_url
+
+
+        '  initialization
+        sPost = ""
+        iii = 0
+
+        'Encoding the post data should technically not be neccessary in this case but it's good practice.
+        sPost = System.Web.HttpUtility.UrlEncode($"TEST")
+        'Defining request to be used.
+        responseText = ""
+        requestWriter = Nothing
+        'Defining use of proper method(POST), content-length(0) and content type.
+        '//This is important
+        webRequest = Net.HttpWebRequest.Create(postData)
+        'Setting method incase not defined above.
+        webRequest.Method = "POST"
+        'Setting content length
+        webRequest.ContentLength = Encoding.UTF8.GetByteCount(responseText)
+        'Setting content type.
+        webRequest.ContentType = "application/x-www-form-urlencoded"
+
+        ' The connection is closed after each call rather than reused.
+        webRequest.KeepAlive = False
+
+        reply = "Query Executed Successfully!"
+
+
+        Try
+            requestWriter = New IO.StreamWriter(webRequest.GetRequestStream)
+
+            ' Writing post data.
+            requestWriter.Write(responseText)
+
+
+        Catch ex As Exception
+
+            iii = iii + 1
+            reply = ex.Message
+        End Try
+        Application.DoEvents()
+
+        'Sending Web Request.
+        If iii <= 0 Then
+
+            requestWriter.Close()
+            ' Get response  
+            Dim response As Net.HttpWebResponse = webRequest.GetResponse()
+            Using reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream())
+                'Reading completion from post request.
+                reply = reader.ReadToEnd()
+                reader.Close()
+            End Using
+        End If
+
+        ' Line breaks are removed before the reply is parsed as XML.
+        repString = Replace(reply, vbCrLf, "")
+
+        sr = New System.IO.StringReader(repString)
+        dset = New DataSet
+        dset.ReadXml(sr)
+
+        ' Any further tables in the reply are dropped.
+        dTable = dset.Tables(0)
+
+        Return dTable
+
+    End Function
+
+
+End Module
