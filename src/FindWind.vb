@@ -128,7 +128,7 @@ Public Class FindWind
 
     End Sub
 
-    Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown
 
         If e.KeyCode = Keys.Enter Then
             sHelpSele = True

@@ -3,7 +3,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class OEUpdtSLS_DXB
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdColl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdColl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdColl.Click
         sLinkBranch = brancode.Text
         sLinkDoc = vochno.Text
         Dim bcode As Integer
@@ -26,11 +26,11 @@ Partial Public Class OEUpdtSLS_DXB
         ShowSourceDoc(bcode, sType, sDoc)
 
     End Sub
-    Private Sub corrcode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub corrcode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles corrcode.TextChanged
 
     End Sub
 
-    Private Sub dcexist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dcexist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dcexist.Click
 
     End Sub
 

@@ -189,6 +189,9 @@ Partial Public Class OEUpdtSLS_DXB
         End If
         ' This counts trimmed characters. For example, 120 characters shows "120 / 500".
         ntermsncond.Text = Len(Trim(termsncond.Text)) & " / 500"
+        ' The amount collected against the document: CRV receipts, or CPV payments for SRT.
+        tcollamnt.Text = Val(getitem(dsnCompType, dsnCompStr, "select sum(ifnull(tcollamnt,0)*drcrsign)*-1 from oemast where (iscancel is null or iscancel<=0) " _
+            & "and doctype=@p0 and refbrancode=@p1 and refdoctype=@p2 and refdocno=@p3", IIf(vochtype.Text = "SRT", "CPV", "CRV"), Val(brancode.Text), Trim(vochtype.Text), Trim(vochno.Text)))
 
         PopulateDataGridView()
         RefrTotal()

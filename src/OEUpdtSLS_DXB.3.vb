@@ -2,7 +2,7 @@ Imports System.Math
 Partial Public Class OEUpdtSLS_DXB
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdsav_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdsav_Click(sender As System.Object, e As System.EventArgs) Handles cmdSav.Click
         RefrTotal()
         ' Each check below runs only while no earlier one has failed, so at most one warning is
         ' shown per click.
@@ -54,8 +54,8 @@ Partial Public Class OEUpdtSLS_DXB
             moption = MsgBox("Invalid Commission 2 Code, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
-        ' Passes only when the trimmed number is 12 characters or longer.
-        If misErrors <= 0 And Len(Trim(telno.Text)) <= 11 Then
+        ' Passes only when the trimmed number is 11 characters or longer.
+        If misErrors <= 0 And Len(Trim(telno.Text)) < 11 Then
             moption = MsgBox("Invalid Contact Number (should be of 11 digit mobile number atleast), Please correct!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If

@@ -6,7 +6,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class OEUpdtSLS_DXB
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRev.Click
         ' Clearing both CurRec and AddMode leaves edit mode and reloads the screen through
         ' InitReco.
         CurRec = VariantType.Empty
@@ -14,7 +14,7 @@ Partial Public Class OEUpdtSLS_DXB
         InitReco()
 
     End Sub
-    Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFind.Click
         Dim mValue As String = ""
 
         TabControl1.SelectedTab = TabPage1
@@ -30,7 +30,7 @@ Partial Public Class OEUpdtSLS_DXB
         InitReco()
     End Sub
 
-    Private Sub cmdPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrev.Click
         Dim RecDt As DataTable
         Dim mVochNo As String = ""
 
@@ -61,7 +61,7 @@ Partial Public Class OEUpdtSLS_DXB
         AddMode = VariantType.Empty
         InitReco()
     End Sub
-    Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         Dim RecDt As DataTable
         Dim mVochNo As String = ""
 
@@ -87,27 +87,27 @@ Partial Public Class OEUpdtSLS_DXB
         AddMode = VariantType.Empty
         InitReco()
     End Sub
-    Private Sub cartamnt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cartamnt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cartamnt.TextChanged
         ' Totals are recalculated only while editing, so loading a voucher for viewing does not
         ' trigger RefrTotal on every amount change.
         If AddMode >= 1 Then RefrTotal()
     End Sub
-    Private Sub adjamnt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub adjamnt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles adjamnt.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
-    Private Sub h_corrcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_corrcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_corrcode.Click
         If AddMode < 1 Then Exit Sub
         corrcode.Text = HelpShow("acctcode", Me.Name, corrcode.Text, "acctcode", CInt(brancode.Text), "")
         corrcode.Focus()
     End Sub
-    Private Sub corrcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub corrcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles corrcode.KeyDown
         If AddMode < 1 Then Exit Sub
         ' F2 opens the same account help as the button next to the field.
         If (e.KeyCode <> Keys.F2) Then Exit Sub
         corrcode.Text = HelpShow("acctcode", Me.Name, corrcode.Text, "acctcode", CInt(brancode.Text), "")
         corrcode.Focus()
     End Sub
-    Private Sub corrcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub corrcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles corrcode.LostFocus
         Dim RecDt As DataTable
         ' Only this code field is skipped entirely outside edit mode. The other code fields still
         ' clear and reload their descriptions when viewing, and only suppress the invalid-code
@@ -144,18 +144,18 @@ Partial Public Class OEUpdtSLS_DXB
         End If
 
     End Sub
-    Private Sub h_cartcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_cartcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_cartcode.Click
         If AddMode < 1 Then Exit Sub
         cartcode.Text = HelpShow("acctcode", Me.Name, cartcode.Text, "acctcode", CInt(brancode.Text), "")
         cartcode.Focus()
     End Sub
-    Private Sub cartcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cartcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cartcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If (e.KeyCode <> Keys.F2) Then Exit Sub
         cartcode.Text = HelpShow("acctcode", Me.Name, cartcode.Text, "acctcode", CInt(brancode.Text), "")
         cartcode.Focus()
     End Sub
-    Private Sub cartcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cartcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cartcode.LostFocus
         Dim RecDt As DataTable
         ' The description is cleared first, so a blank or unknown code leaves it empty rather than
         ' showing the previous account's name.
@@ -174,18 +174,18 @@ Partial Public Class OEUpdtSLS_DXB
         End If
 
     End Sub
-    Private Sub h_adjcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_adjcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_adjcode.Click
         If AddMode < 1 Then Exit Sub
         adjcode.Text = HelpShow("acctcode", Me.Name, adjcode.Text, "acctcode", CInt(brancode.Text), "")
         adjcode.Focus()
     End Sub
-    Private Sub adjcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub adjcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles adjcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If (e.KeyCode <> Keys.F2) Then Exit Sub
         adjcode.Text = HelpShow("acctcode", Me.Name, adjcode.Text, "acctcode", CInt(brancode.Text), "")
         adjcode.Focus()
     End Sub
-    Private Sub adjcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub adjcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles adjcode.LostFocus
         Dim RecDt As DataTable
         adjdesc.Text = ""
         If Len(Trim(adjcode.Text)) <> 0 Then
@@ -202,18 +202,18 @@ Partial Public Class OEUpdtSLS_DXB
         End If
 
     End Sub
-    Private Sub h_plumbcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_plumbcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_plumbcode.Click
         If AddMode < 1 Then Exit Sub
         plumbcode.Text = HelpShow("acctcode", Me.Name, plumbcode.Text, "acctcode", CInt(brancode.Text), "")
         plumbcode.Focus()
     End Sub
-    Private Sub plumbcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub plumbcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles plumbcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If (e.KeyCode <> Keys.F2) Then Exit Sub
         plumbcode.Text = HelpShow("acctcode", Me.Name, plumbcode.Text, "acctcode", CInt(brancode.Text), "")
         plumbcode.Focus()
     End Sub
-    Private Sub plumbcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub plumbcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles plumbcode.LostFocus
         Dim RecDt As DataTable
         plumbdesc.Text = ""
         If Len(Trim(plumbcode.Text)) <> 0 Then
@@ -230,19 +230,19 @@ Partial Public Class OEUpdtSLS_DXB
         End If
 
     End Sub
-    Private Sub h_cardcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_cardcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_cardcode.Click
         If AddMode < 1 Then Exit Sub
         cardcode.Text = HelpShow("acctcode", Me.Name, cardcode.Text, "acctcode", CInt(brancode.Text), "")
         cardcode.Focus()
 
     End Sub
-    Private Sub cardcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cardcode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cardcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If (e.KeyCode <> Keys.F2) Then Exit Sub
         cardcode.Text = HelpShow("acctcode", Me.Name, cardcode.Text, "acctcode", CInt(brancode.Text), "")
         cardcode.Focus()
     End Sub
-    Private Sub cardcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cardcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cardcode.LostFocus
         Dim RecDt As DataTable
         carddesc.Text = ""
         If Len(Trim(cardcode.Text)) <> 0 Then
@@ -258,7 +258,7 @@ Partial Public Class OEUpdtSLS_DXB
             End If
         End If
     End Sub
-    Private Sub h_squoteno_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_squoteno_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_squoteno.Click
         If AddMode < 1 Then Exit Sub
         ' The help list follows the same rule as the validation below: invoices for returns,
         ' quotations otherwise.
@@ -269,7 +269,7 @@ Partial Public Class OEUpdtSLS_DXB
         End If
         squoteno.Focus()
     End Sub
-    Private Sub squoteno_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub squoteno_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles squoteno.KeyDown
         If AddMode < 1 Then Exit Sub
         If (e.KeyCode <> Keys.F2) Then Exit Sub
         If vochtype.Text = "SRT" Then
@@ -279,7 +279,7 @@ Partial Public Class OEUpdtSLS_DXB
         End If
         squoteno.Focus()
     End Sub
-    Private Sub squoteno_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub squoteno_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles squoteno.LostFocus
         Dim xData As DataTable
         If Len(Trim(squoteno.Text)) = 0 Then Exit Sub
         ' For a sales return (SRT) the reference must be a cash sale (CSL) voucher in the same

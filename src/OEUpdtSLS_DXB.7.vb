@@ -78,14 +78,14 @@ Partial Public Class OEUpdtSLS_DXB
         On Error GoTo 0
     End Sub
 
-    Private Sub h_commcode2_Click(sender As Object, e As EventArgs)
+    Private Sub h_commcode2_Click(sender As Object, e As EventArgs) Handles h_commcode2.Click
         If AddMode >= 1 Then
             commcode2.Text = HelpShow("acctcode", Name, commcode2.Text, "acctcode", brancode.Text, "")
             commcode2.Focus()
         End If
     End Sub
 
-    Private Sub commcode2_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub commcode2_KeyDown(sender As Object, e As KeyEventArgs) Handles commcode2.KeyDown
         If AddMode >= 1 Then
             If e.KeyCode = Keys.F2 Then
                 commcode2.Text = HelpShow("acctcode", Name, commcode2.Text, "acctcode", brancode.Text, "")
@@ -94,7 +94,7 @@ Partial Public Class OEUpdtSLS_DXB
         End If
     End Sub
 
-    Private Sub commcode2_LostFocus(sender As Object, e As EventArgs)
+    Private Sub commcode2_LostFocus(sender As Object, e As EventArgs) Handles commcode2.LostFocus
         Dim dtTable As DataTable
         commdesc2.Text = ""
         ' Any non-blank code counts as true here. A blank code just leaves the description empty.
@@ -116,18 +116,18 @@ Partial Public Class OEUpdtSLS_DXB
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub sperdesc_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub sperdesc_SelectedIndexChanged(sender As Object, e As EventArgs) Handles sperdesc.SelectedIndexChanged
         If AddMode >= 1 Then
             spercode.Text = sperdesc.SelectedValue
         End If
     End Sub
 
 
-    Private Sub plumbchgs_TextChanged(sender As Object, e As EventArgs)
+    Private Sub plumbchgs_TextChanged(sender As Object, e As EventArgs) Handles plumbchgs.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub cardchgs_TextChanged(sender As Object, e As EventArgs)
+    Private Sub cardchgs_TextChanged(sender As Object, e As EventArgs) Handles cardchgs.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
@@ -135,11 +135,11 @@ Partial Public Class OEUpdtSLS_DXB
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub ExitToolStripMenuItem2_Click(sender As Object, e As EventArgs)
+    Private Sub ExitToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem2.Click
         Me.Close()
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
     End Sub
     Private Sub ShowStock()
@@ -186,15 +186,15 @@ Partial Public Class OEUpdtSLS_DXB
 
     End Sub
 
-    Private Sub cmdext_Click(sender As Object, e As EventArgs)
+    Private Sub cmdext_Click(sender As Object, e As EventArgs) Handles cmdExt.Click
         Me.Close()
     End Sub
 
-    Private Sub commamnt2_TextChanged(sender As Object, e As EventArgs)
+    Private Sub commamnt2_TextChanged(sender As Object, e As EventArgs) Handles commamnt2.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub cmdCopy_Click(sender As Object, e As EventArgs)
+    Private Sub cmdCopy_Click(sender As Object, e As EventArgs) Handles cmdCopy.Click
         TabControl1.SelectedTab = TabPage1
         ' A new voucher is started only from view mode. In entry mode only the tab and form
         ' activation are refreshed.
@@ -209,7 +209,7 @@ Partial Public Class OEUpdtSLS_DXB
         ActiForm()
     End Sub
 
-    Private Sub h_reference_Click(sender As Object, e As EventArgs)
+    Private Sub h_reference_Click(sender As Object, e As EventArgs) Handles h_reference.Click
         If AddMode >= 1 Then reference.Text = HelpShow("reference", Name, reference.Text, "refdesc", brancode.Text, "")
     End Sub
 
@@ -217,18 +217,18 @@ Partial Public Class OEUpdtSLS_DXB
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub termsncond_TextChanged(sender As Object, e As EventArgs)
+    Private Sub termsncond_TextChanged(sender As Object, e As EventArgs) Handles termsncond.TextChanged
         ' This only shows the trimmed length against a limit of 500; it does not restrict the
         ' text.
         ntermsncond.Text = Len(Trim(termsncond.Text)) & " / 500"
     End Sub
 
 
-    Private Sub cmdPrvw_Click(sender As Object, e As EventArgs)
+    Private Sub cmdPrvw_Click(sender As Object, e As EventArgs) Handles cmdPrnt.Click
         RefrPrnt(3)
     End Sub
 
-    Private Sub cmdInvcsPict_Click(sender As Object, e As EventArgs)
+    Private Sub cmdInvcsPict_Click(sender As Object, e As EventArgs) Handles cmdPrntPict.Click
         RefrPrnt(2)
     End Sub
 

@@ -237,6 +237,116 @@ Partial Public Class OEUpdtSLS_DXB
         InitializeComponent()
     End Sub
 
+    Private Sub OEUpdtSLS_DXB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        brancode.Text = sBranCode
+        vochtype.Text = sVochType
+        mCurrDate = Today
+        AlowAdd = sAlowAdd : AlowEdt = sAlowEdt : AlowDel = sAlowDel : AlowPrnt = sAlowPrnt
+        Me.Text = IIf(vochtype.Text = "SRT", "Tax Credit Note", "Tax Invoice") & " (" & vochtype.Text & ") - " & sBranDesc
+        BindSalesPersons(sperdesc, brancode.Text)
+        SetupGridView1()
+        InitReco()
+    End Sub
+
+    Private Sub SetupGridView1()
+        SetupSaleGrid(DataGridView1)
+    End Sub
+
+    ''' <summary>
+    ''' Outside add mode, CurRec is set when vochno names a saved voucher; then the form is
+    ''' refreshed and activated.
+    ''' </summary>
+    Private Sub InitReco()
+        If AddMode = vbEmpty Then
+            CurRec = IIf(check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag, "brancode=" & Val(brancode.Text) & " and vochtype='" & SqlText(vochtype.Text) & "' and vochno='" & SqlText(vochno.Text) & "'"), vbNull, vbEmpty)
+        End If
+        RefrForm()
+        ActiForm()
+    End Sub
+
+    Private Sub cmdNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdNew.Click
+        TabControl1.SelectedTab = TabPage1
+        If AddMode = vbEmpty Then
+            AddMode = vbNull
+            CurRec = vbEmpty
+            InitReco()
+        End If
+    End Sub
+
+    Private Sub cmdEdt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdEdt.Click
+        TabControl1.SelectedTab = TabPage1
+        If AddMode = vbEmpty Then AddMode = vbNull
+        ActiForm()
+    End Sub
+
+    ''' <summary>
+    ''' Cancels the document, its lines, receipts and texts and removes its postings. It refuses
+    ''' when payments exist or the date lies in a posted period.
+    ''' </summary>
+    Private Sub cmdDel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdDel.Click
+        TabControl1.SelectedTab = TabPage1
+        If AddMode <> vbEmpty Then Exit Sub
+        If Val(tcollamnt.Text) <> 0.0 Then
+            MsgBox("Payment exist, first remove Payments, Document cannot be cancelled/deleted") : Exit Sub
+        End If
+        If Not ChckPerd(vochdate.Value) Then MsgBox("Cannot delete transactions in Posted Period", , "WARNING") : Exit Sub
+        If MsgBox("Are You Sure, Cancel this document ?", MsgBoxStyle.YesNo, "Question") <> vbYes Then Exit Sub
+        Dim sCanc As String = "iscancel=1,cancuser=@p3,cancdttm=@p4 where brancode=@p0 and "
+        mErrMessage = ""
+        For Each sQuery In {"update ictran" & sYearTag & " set iscancel=1 where brancode=@p0 and vochtype=@p1 and vochno=@p2",
+                            "update glmast" & sYearTag & " set " & sCanc & "vochtype=@p1 and vochno=@p2",
+                            "update oemast" & sYearTag & " set " & sCanc & "refdoctype=@p1 and refdocno=@p2",
+                            "update dmmast" & sYearTag & " set " & sCanc & "vochtype=@p1 and vochno=@p2",
+                            "update addocstext" & sYearTag & " set " & sCanc & "doctype=@p1 and docno=@p2"}
+            If Len(mErrMessage) = 0 Then mErrMessage = exec_sql(dsnCompType, dsnCompStr, sQuery, Val(brancode.Text), vochtype.Text, vochno.Text, sUserId, Format(Now, "yyyy/MM/dd hh:mm"))
+        Next
+        RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
+        If Len(Trim(mErrMessage)) > 0 Then
+            txtMessage.Text = mErrMessage
+            MsgBox("Cancellation Failed ...... " & Trim(mErrMessage)) : Exit Sub
+        End If
+        MsgBox("Document Cancelled Seccessfully!")
+        vochno.Text = "" : AddMode = vbEmpty : CurRec = vbEmpty
+        InitReco()
+    End Sub
+
+    Private Sub BAdd1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BAdd1.Click
+        If AddMode < 1 Then Exit Sub
+        DataGridView1.Rows.Add()
+        DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("serial").Value = DataGridView1.Rows.Count
+        DataGridView1.CurrentCell = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("locacode")
+    End Sub
+
+    Private Sub BDel1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BDel1.Click
+        If AddMode < 1 Or DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        DataGridView1.Rows.Remove(DataGridView1.CurrentRow)
+        RefrTotal()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the lines of the quotation in squoteno (for SRT, the CSL invoice) into the grid.
+    ''' </summary>
+    Private Sub pickQuote_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pickQuote.Click
+        If AddMode < 1 Or Len(Trim(squoteno.Text)) = 0 Then Exit Sub
+        Dim sType As String = vochtype.Text, sNo As String = vochno.Text
+        vochtype.Text = IIf(sType = "SRT", "CSL", "SQT") : vochno.Text = squoteno.Text
+        PopulateDataGridView()
+        vochtype.Text = sType : vochno.Text = sNo
+        RefrTotal()
+    End Sub
+
+    ''' <summary>
+    ''' Saves the invoice's report as a .xls file, through the report window's XLS export.
+    ''' </summary>
+    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+        RefrPrnt(0)
+        If dtTable.Rows.Count <= 0 Then Exit Sub
+        Using objHTML As New ShowHTMLRpt
+            objHTML.WebBrowser1.DocumentText = ConvertToHtmlFileTAX(0)
+            objHTML.cmdXLS.PerformClick()
+        End Using
+    End Sub
+
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Partial Public Class OEUpdtSLS_IXVOTIA
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdColl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdColl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdColl.Click
         ' Set before the error-trapped call, so they hold even if the voucher fails to open.
         sLinkBranch = brancode.Text
         sLinkDoc = vochno.Text
@@ -18,7 +18,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         On Error GoTo 0
     End Sub
 
-    Private Sub creddays_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub creddays_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles creddays.TextChanged
         If AddMode >= 1 Then
             ' Val turns empty or non-numeric text into 0, which makes the due date the voucher
             ' date itself.

@@ -55,7 +55,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         cmdSMS.Enabled = cmdPrnt.Enabled And (vochtype.Text = "SLS" Or vochtype.Text = "CSL")
     End Sub
 
-    Private Sub cmdNew_Click(sender As Object, e As EventArgs)
+    Private Sub cmdNew_Click(sender As Object, e As EventArgs) Handles cmdNew.Click
         TabControl1.SelectedTab = TabPage1
         ' A second New click while already adding does nothing, so the entry in progress is kept.
         If AddMode = vbEmpty Then
@@ -66,14 +66,14 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub cmdEdt_Click(sender As Object, e As EventArgs)
+    Private Sub cmdEdt_Click(sender As Object, e As EventArgs) Handles cmdEdt.Click
         TabControl1.SelectedTab = TabPage1
         If AddMode = vbEmpty Then
             AddMode = vbNull
         End If
         ActiForm()
     End Sub
-    Private Sub cmdDel_Click(sender As Object, e As EventArgs)
+    Private Sub cmdDel_Click(sender As Object, e As EventArgs) Handles cmdDel.Click
         TabControl1.SelectedTab = TabPage1
         If AddMode = vbEmpty Then
             Dim vDate As Date

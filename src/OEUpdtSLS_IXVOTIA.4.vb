@@ -10,7 +10,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
 
     
-    Private Sub cmdsav_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdsav_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSav.Click
         Dim mChoice As VariantType
 
         misErrors = Nothing

@@ -2,12 +2,12 @@ Imports MySql.Data.MySqlClient
 Partial Public Class OEUpdtSLS_IXVOTIA
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdrev_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdrev_Click(sender As System.Object, e As System.EventArgs) Handles cmdRev.Click
         ' Clearing both flags makes InitReco start in view mode with no current record.
         CurRec = VariantType.Empty : AddMode = VariantType.Empty : Call InitReco()
     End Sub
 
-    Private Sub cmdFind_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdFind_Click(sender As System.Object, e As System.EventArgs) Handles cmdFind.Click
         TabControl1.SelectedTab = TabPage1
         Dim mySelection As String = ""
         ' An empty result means the lookup was cancelled, and the displayed voucher is left
@@ -19,7 +19,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub cmdPrev_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdPrev_Click(sender As System.Object, e As System.EventArgs) Handles cmdPrev.Click
         TabControl1.SelectedTab = TabPage1
         Dim tmpVochNo As String = "", temp As DataTable, myCurDate As DateTime
         ' The previous voucher is the largest number below the current one. vochno is compared as
@@ -38,7 +38,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         If Len(Trim(tmpVochNo)) <> 0 Then vochno.Text = tmpVochNo : AddMode = VariantType.Empty : InitReco()
     End Sub
 
-    Private Sub cmdNext_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdNext_Click(sender As System.Object, e As System.EventArgs) Handles cmdNext.Click
         TabControl1.SelectedTab = TabPage1
         Dim tmpVochNo As String = "", temp As DataTable, myCurDate As DateTime
         ' The next voucher is the smallest number above the current one. This uses the same string
@@ -51,13 +51,13 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         If Len(Trim(tmpVochNo)) <> 0 Then vochno.Text = tmpVochNo : AddMode = VariantType.Empty : InitReco()
     End Sub
 
-    Private Sub cartamnt_TextChanged(sender As Object, e As System.EventArgs)
+    Private Sub cartamnt_TextChanged(sender As Object, e As System.EventArgs) Handles cartamnt.TextChanged
         ' Totals are recalculated only while editing. This keeps totals from being recomputed
         ' while a stored voucher is loaded into the boxes.
         If AddMode >= 1 Then Call RefrTotal()
     End Sub
 
-    Private Sub adjamnt_TextChanged(sender As Object, e As System.EventArgs)
+    Private Sub adjamnt_TextChanged(sender As Object, e As System.EventArgs) Handles adjamnt.TextChanged
         If AddMode >= 1 Then Call RefrTotal()
     End Sub
 
@@ -69,7 +69,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         If AddMode >= 1 Then Call RefrTotal()
     End Sub
 
-    Private Sub h_corrcode_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub h_corrcode_Click(sender As System.Object, e As System.EventArgs) Handles h_corrcode.Click
         If AddMode < 1 Then Exit Sub
         corrcode.Text = HelpShow("acctcode", Me.Name, corrcode.Text, "acctcode", brancode.Text, "")
         ' Focus goes back to the code box so that leaving it fires LostFocus, which validates the
@@ -77,7 +77,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         corrcode.Focus()
     End Sub
 
-    Private Sub corrcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub corrcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles corrcode.KeyDown
         If AddMode < 1 Then Exit Sub
         ' Only F2 opens the account lookup. Other keys are handled normally.
         If e.KeyCode <> Keys.F2 Then Exit Sub
@@ -85,7 +85,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         corrcode.Focus()
     End Sub
 
-    Private Sub corrcode_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub corrcode_LostFocus(sender As Object, e As System.EventArgs) Handles corrcode.LostFocus
         ' Nothing is cleared or looked up outside edit mode, so a loaded voucher keeps its stored
         ' description.
         If AddMode >= 1 Then
@@ -123,20 +123,20 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     End Sub
 
 
-    Private Sub h_cartcode_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub h_cartcode_Click(sender As System.Object, e As System.EventArgs) Handles h_cartcode.Click
         If AddMode < 1 Then Exit Sub
         cartcode.Text = HelpShow("acctcode", Me.Name, cartcode.Text, "acctcode", brancode.Text, "")
         cartcode.Focus()
     End Sub
 
-    Private Sub cartcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cartcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles cartcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode <> Keys.F2 Then Exit Sub
         cartcode.Text = HelpShow("acctcode", Me.Name, cartcode.Text, "acctcode", brancode.Text, "")
         cartcode.Focus()
     End Sub
 
-    Private Sub cartcode_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub cartcode_LostFocus(sender As Object, e As System.EventArgs) Handles cartcode.LostFocus
         ' Unlike corrcode, the description is cleared and reloaded in any mode. Only the
         ' invalid-code message is limited to edit mode.
         cartdesc.Text = ""
@@ -154,20 +154,20 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub h_adjcode_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub h_adjcode_Click(sender As System.Object, e As System.EventArgs) Handles h_adjcode.Click
         If AddMode < 1 Then Exit Sub
         adjcode.Text = HelpShow("acctcode", Me.Name, adjcode.Text, "acctcode", brancode.Text, "")
         adjcode.Focus()
     End Sub
 
-    Private Sub adjcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub adjcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles adjcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode <> Keys.F2 Then Exit Sub
         adjcode.Text = HelpShow("acctcode", Me.Name, adjcode.Text, "acctcode", brancode.Text, "")
         adjcode.Focus()
     End Sub
 
-    Private Sub adjcode_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub adjcode_LostFocus(sender As Object, e As System.EventArgs) Handles adjcode.LostFocus
         adjdesc.Text = ""
         If Len(Trim(adjcode.Text)) <> 0 Then
             Dim temp As DataTable
@@ -183,20 +183,20 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub h_plumbcode_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub h_plumbcode_Click(sender As System.Object, e As System.EventArgs) Handles h_plumbcode.Click
         If AddMode < 1 Then Exit Sub
         plumbcode.Text = HelpShow("acctcode", Me.Name, plumbcode.Text, "acctcode", brancode.Text, "")
         plumbcode.Focus()
     End Sub
 
-    Private Sub plumbcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub plumbcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles plumbcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode <> Keys.F2 Then Exit Sub
         plumbcode.Text = HelpShow("acctcode", Me.Name, plumbcode.Text, "acctcode", brancode.Text, "")
         plumbcode.Focus()
     End Sub
 
-    Private Sub plumbcode_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub plumbcode_LostFocus(sender As Object, e As System.EventArgs) Handles plumbcode.LostFocus
         plumbdesc.Text = ""
         If Len(Trim(plumbcode.Text)) <> 0 Then
             Dim temp As DataTable
@@ -212,20 +212,20 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub h_cardcode_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub h_cardcode_Click(sender As System.Object, e As System.EventArgs) Handles h_cardcode.Click
         If AddMode < 1 Then Exit Sub
         cardcode.Text = HelpShow("acctcode", Me.Name, cardcode.Text, "acctcode", brancode.Text, "")
         cardcode.Focus()
     End Sub
 
-    Private Sub cardcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cardcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles cardcode.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode <> Keys.F2 Then Exit Sub
         cardcode.Text = HelpShow("acctcode", Me.Name, cardcode.Text, "acctcode", brancode.Text, "")
         cardcode.Focus()
     End Sub
 
-    Private Sub cardcode_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub cardcode_LostFocus(sender As Object, e As System.EventArgs) Handles cardcode.LostFocus
         carddesc.Text = ""
         If Len(Trim(cardcode.Text)) <> 0 Then
             Dim temp As DataTable
@@ -241,7 +241,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub h_squoteno_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub h_squoteno_Click(sender As System.Object, e As System.EventArgs) Handles h_squoteno.Click
         If AddMode < 1 Then Exit Sub
         ' The lookup list depends on the voucher type and matches the check done in
         ' squoteno_LostFocus.
@@ -253,7 +253,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         squoteno.Focus()
     End Sub
 
-    Private Sub squoteno_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub squoteno_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles squoteno.KeyDown
         If AddMode < 1 Then Exit Sub
         If e.KeyCode <> Keys.F2 Then Exit Sub
         If vochtype.Text = "SRT" Then
@@ -264,7 +264,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         squoteno.Focus()
     End Sub
 
-    Private Sub squoteno_LostFocus(sender As Object, e As System.EventArgs)
+    Private Sub squoteno_LostFocus(sender As Object, e As System.EventArgs) Handles squoteno.LostFocus
         If Len(Trim(squoteno.Text)) <> 0 Then
             ' A sales return (SRT) must refer to an uncancelled CSL voucher of the same branch.
             ' Every other type must refer to an uncancelled SQT voucher. A NULL or zero iscancel

@@ -106,7 +106,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
         On Error GoTo 0
     End Sub
-    Private Sub h_commcode2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_commcode2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_commcode2.Click
         If AddMode >= 1 Then
             commcode2.Text = HelpShow("acctcode", Me.Name, commcode2.Text, "acctcode", brancode.Text, "")
             commcode2.Focus()
@@ -114,7 +114,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
     End Sub
 
-    Private Sub commcode2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub commcode2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles commcode2.KeyDown
         If AddMode >= 1 Then
             ' F2 opens the same account lookup as the help button.
             If e.KeyCode = Keys.F2 Then
@@ -124,7 +124,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         End If
     End Sub
 
-    Private Sub commcode2_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub commcode2_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles commcode2.LostFocus
 
         Dim dtTable As DataTable
         commdesc2.Text = ""
@@ -158,7 +158,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub sperdesc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub sperdesc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sperdesc.SelectedIndexChanged
         If AddMode >= 1 Then
             ' The salesperson code follows the list only while adding or editing, so browsing
             ' records doesn't overwrite it.
@@ -167,11 +167,11 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
     End Sub
 
-    Private Sub plumbchgs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub plumbchgs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles plumbchgs.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub cardchgs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cardchgs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cardchgs.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
@@ -179,16 +179,16 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
-    Private Sub ExitToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem2.Click
         Me.Close()
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
 
     End Sub
 
-    Private Sub cmdSMS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSMS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSMS.Click
 
         Dim rmessage As String, sReply As VariantType
         Dim sQuery, mask, mobile, msg, response As String
@@ -267,11 +267,11 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         If IsDBNull(dtTable.Rows(0).Item("wtpunit")) Then  Else wtpunit.Text = Val(dtTable.Rows(0).Item("wtpunit"))
 
     End Sub
-    Private Sub cmdext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExt.Click
         Me.Close()
     End Sub
 
-    Private Sub commamnt2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub commamnt2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles commamnt2.TextChanged
         If AddMode >= 1 Then RefrTotal()
     End Sub
 
@@ -279,7 +279,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     ''' Copying starts only from view mode, with AddMode at vbEmpty. It clears the record pointer,
     ''' dates the voucher now and marks its number as new.
     ''' </summary>
-    Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
         TabControl1.SelectedTab = TabPage1
         If AddMode = vbEmpty Then
             vochno.Text = "**NEW**" : CurRec = 0
@@ -294,21 +294,21 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     End Sub
 
 
-    Private Sub h_reference_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub h_reference_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles h_reference.Click
         If AddMode >= 1 Then
             reference.Text = HelpShow("reference", Me.Name, reference.Text, "refdesc", brancode.Text, "")
         End If
     End Sub
 
-    Private Sub tcollamnt_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tcollamnt_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tcollamnt.TextChanged
 
     End Sub
 
-    Private Sub cmdPrvw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdPrvw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrnt.Click
         Call RefrPrnt(3)
     End Sub
 
-    Private Sub cmdInvcsPict_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdInvcsPict_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrntPict.Click
         Call RefrPrnt(2)
 
     End Sub

@@ -243,4 +243,78 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     Public Sub New()
         InitializeComponent()
     End Sub
+
+    Private Sub OEUpdtSLS_IXVOTIA_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        brancode.Text = sBranCode
+        vochtype.Text = sVochType
+        mCurrDate = Today
+        AlowAdd = sAlowAdd : AlowEdt = sAlowEdt : AlowDel = sAlowDel : AlowPrnt = sAlowPrnt
+        Me.Text = IIf(vochtype.Text = "SRT", "Sales Returns", "Sales Invoice") & " (" & vochtype.Text & ") - " & sBranDesc
+        BindSalesPersons(sperdesc, brancode.Text)
+        maskname.Items.Clear()
+        maskname.Items.AddRange(Split(sSMSMasks, ","))
+        SetupGridView1()
+        InitReco()
+    End Sub
+
+    Private Sub SetupGridView1()
+        SetupSaleGrid(DataGridView1)
+    End Sub
+
+    ''' <summary>
+    ''' Outside add mode, CurRec is set when vochno names a saved voucher; then the form is
+    ''' refreshed and activated.
+    ''' </summary>
+    Private Sub InitReco()
+        If AddMode = vbEmpty Then
+            CurRec = IIf(check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag, "brancode=" & Val(brancode.Text) & " and vochtype='" & SqlText(vochtype.Text) & "' and vochno='" & SqlText(vochno.Text) & "'"), vbNull, vbEmpty)
+        End If
+        RefrForm()
+        ActiForm()
+    End Sub
+
+    Private Sub BAdd1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BAdd1.Click
+        If AddMode < 1 Then Exit Sub
+        DataGridView1.Rows.Add()
+        DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("serial").Value = DataGridView1.Rows.Count
+        DataGridView1.CurrentCell = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("locacode")
+    End Sub
+
+    Private Sub BDel1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BDel1.Click
+        If AddMode < 1 Or DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        DataGridView1.Rows.Remove(DataGridView1.CurrentRow)
+        RefrTotal()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the lines of the quotation in squoteno (for SRT, the CSL invoice) into the grid.
+    ''' </summary>
+    Private Sub pickQuote_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pickQuote.Click
+        If AddMode < 1 Or Len(Trim(squoteno.Text)) = 0 Then Exit Sub
+        Dim sType As String = vochtype.Text, sNo As String = vochno.Text
+        vochtype.Text = IIf(sType = "SRT", "CSL", "SQT") : vochno.Text = squoteno.Text
+        PopulateDataGridView()
+        vochtype.Text = sType : vochno.Text = sNo
+        RefrTotal()
+    End Sub
+
+    Private Sub cmdSwBranch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSwBranch.Click
+        Dim sCode As String = InputBox("Branch Code :", "Switch Branch", brancode.Text)
+        If Len(Trim(sCode)) = 0 Then Exit Sub
+        If Not LoadBranch(sCode) Then MsgBox("Invalid Branch Code!") : Exit Sub
+        vochno.Text = "" : AddMode = vbEmpty
+        OEUpdtSLS_IXVOTIA_Load(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Saves the invoice's report as a .xls file, through the report window's XLS export.
+    ''' </summary>
+    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+        RefrPrnt(0)
+        If dtTable.Rows.Count <= 0 Then Exit Sub
+        Using objHTML As New ShowHTMLRpt
+            objHTML.WebBrowser1.DocumentText = ConvertToHtmlFileTAX(0)
+            objHTML.cmdXLS.PerformClick()
+        End Using
+    End Sub
 End Class

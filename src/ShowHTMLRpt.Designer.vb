@@ -28,6 +28,9 @@ Partial Class ShowHTMLRpt
         Me.cmdPrnt = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.cmdXLS = New System.Windows.Forms.ToolStripButton()
+        Me.cmdHTML = New System.Windows.Forms.ToolStripButton()
+        Me.cmdPDF = New System.Windows.Forms.ToolStripButton()
+        Me.cmdDoc = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
         Me.cmdExt = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
@@ -41,7 +44,7 @@ Partial Class ShowHTMLRpt
         '
         'ToolStrip
         '
-        Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmdPrvw, Me.cmdPrnt, Me.ToolStripSeparator1, Me.cmdXLS, Me.ToolStripSeparator6, Me.cmdExt, Me.ToolStripSeparator2})
+        Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmdPrvw, Me.cmdPrnt, Me.ToolStripSeparator1, Me.cmdXLS, Me.cmdHTML, Me.cmdPDF, Me.cmdDoc, Me.ToolStripSeparator6, Me.cmdExt, Me.ToolStripSeparator2})
         Me.ToolStrip.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip.Name = "ToolStrip"
         Me.ToolStrip.Padding = New System.Windows.Forms.Padding(0, 0, 2, 0)
@@ -87,6 +90,21 @@ Partial Class ShowHTMLRpt
         Me.cmdXLS.Tag = "F01-03"
         Me.cmdXLS.Text = "X&LS"
         Me.cmdXLS.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        '
+        'cmdHTML
+        '
+        Me.cmdHTML.Name = "cmdHTML"
+        Me.cmdHTML.Text = "&HTML"
+        '
+        'cmdPDF
+        '
+        Me.cmdPDF.Name = "cmdPDF"
+        Me.cmdPDF.Text = "P&DF"
+        '
+        'cmdDoc
+        '
+        Me.cmdDoc.Name = "cmdDoc"
+        Me.cmdDoc.Text = "&Word"
         '
         'ToolStripSeparator6
         '
@@ -174,4 +192,7 @@ Partial Class ShowHTMLRpt
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cmdXLS As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmdHTML As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdPDF As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdDoc As System.Windows.Forms.ToolStripButton
 End Class

@@ -71,7 +71,7 @@ Public Class ShowHTMLRpt
 
     End Sub
 
-    Private Sub cmdHTML_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdHTML_Click(sender As System.Object, e As System.EventArgs) Handles cmdHTML.Click
         Dim saveDoc As New SaveFileDialog()
         saveDoc.Filter = "HTML Documents (*.html)|*.html"
         saveDoc.FileName = "htmlfile1.html"
@@ -121,7 +121,7 @@ Public Class ShowHTMLRpt
         Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 
-    Private Sub cmdPDF_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdPDF_Click(sender As System.Object, e As System.EventArgs) Handles cmdPDF.Click
         Dim saveDoc As New SaveFileDialog()
         saveDoc.Filter = "PDF Documents (*.pdf)|*.pdf"
         saveDoc.FileName = "PDFDocument.PDF"
@@ -161,7 +161,7 @@ Public Class ShowHTMLRpt
         Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 
-    Private Sub cmdDoc_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdDoc_Click(sender As System.Object, e As System.EventArgs) Handles cmdDoc.Click
         Dim saveDoc As New SaveFileDialog()
         ' Same as the XLS export: the HTML text is saved under a .doc name.
         saveDoc.Filter = "Word Documents (*.doc)|*.doc"
