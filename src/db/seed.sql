@@ -55,4 +55,4 @@ INSERT INTO gltran (brancode, vochtype, vochno, tranno, vochdate, acctcode, acct
  (1,'SRT','00000001',3,CURDATE()-INTERVAL 18 DAY,'SAL01','Sales',1500,0,0);
 INSERT INTO oemast (brancode, doctype, docno, docdate, corrcode, refbrancode, refdoctype, refdocno, tcollamnt, collcash, collcheq, collcard, collonline, drcrsign, iscancel) VALUES
  (1,'CRV','00000001',CURDATE()-INTERVAL 39 DAY,'C001',1,'SLS','00000001',10000,10000,0,0,0,-1,0),
- (1,'CPV','00000001',CURDATE()-INTERVAL 17 DAY,'C002',1,'SRT','00000001',1755,1755,0,0,0,1,0);
+ (1,'CPV','00000001',CURDATE()-INTERVAL 17 DAY,'C002',1,'SRT','00000001',1755,1755,0,0,0,-1,0);

@@ -1,0 +1,113 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helpers: the project's database, windows opened through the start's own code, and
+''' answers to the dialogs they show.
+''' </summary>
+Module UI
+    Private bStarted As Boolean
+    Public ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
+    Public ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
+    Public ReadOnly No As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.No
+    Public ReadOnly Cancel As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Cancel
+
+    Function Root() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(d, "src", "db", "startdb"))
+            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
+        Loop
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Opens a window the way the start does, with the database started for it.
+    ''' </summary>
+    Function Open(ByVal ParamArray args() As String) As Form
+        If Not bStarted Then
+            Process.Start(New ProcessStartInfo("sh", IO.Path.Combine(Root(), "src", "db", "startdb")) With {.UseShellExecute = False}).WaitForExit()
+            bStarted = True
+        End If
+        Dim frm As Form = OpenForm(args)
+        frm.Show() : Application.DoEvents()
+        Return frm
+    End Function
+
+    ''' <summary>
+    ''' Runs act; each modal window it opens goes to the next reply, or is answered OK when they
+    ''' run out. Returns the windows' texts (a message box's message).
+    ''' </summary>
+    Function Answer(ByVal act As Action, ByVal ParamArray replies() As Action(Of Form)) As List(Of String)
+        Dim seen As New List(Of String), done As New List(Of Form)
+        Dim t As New Timer With {.Interval = 30}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If f.Modal AndAlso f.Visible AndAlso Not done.Contains(f) Then
+                                       done.Add(f)
+                                       Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       seen.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+                                       If seen.Count <= replies.Length Then replies(seen.Count - 1)(f) Else Ok(f)
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            act()
+            Application.DoEvents()
+        Finally
+            t.Dispose()
+        End Try
+        Return seen
+    End Function
+
+    ''' <summary>
+    ''' Answers a save dialog with the given file.
+    ''' </summary>
+    Function SaveAs(ByVal sFile As String) As Action(Of Form)
+        Return Sub(f)
+                   CType(f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FileDialog).FileName = sFile
+                   f.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Types text into a grid cell as a user does, ending the edit.
+    ''' </summary>
+    Sub Edit(ByVal grid As DataGridView, ByVal iRow As Integer, ByVal sCol As String, ByVal sText As String)
+        grid.CurrentCell = grid.Rows(iRow).Cells(sCol)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = sText
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Types text into a box and leaves it.
+    ''' </summary>
+    Sub Type(ByVal box As Control, ByVal sText As String)
+        box.Focus()
+        box.Text = sText
+        box.FindForm().SelectNextControl(box, True, True, True, True)
+        Application.DoEvents()
+    End Sub
+
+    Sub Press(ByVal ctl As Control, ByVal key As Keys)
+        ctl.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>
+    ''' A control or component of a window, by its name.
+    ''' </summary>
+    Function C(ByVal f As Form, ByVal sName As String) As Object
+        Return f.GetType().GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase).GetValue(f)
+    End Function
+
+    Function Rows(ByVal sSql As String, ByVal ParamArray args() As Object) As DataTable
+        Return getdata(dsnCompType, dsnCompStr, sSql, args)
+    End Function
+
+    Sub Sql(ByVal sSql As String, ByVal ParamArray args() As Object)
+        Assert.Equal("", exec_sql(dsnCompType, dsnCompStr, sSql, args))
+    End Sub
+End Module
