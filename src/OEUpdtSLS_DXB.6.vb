@@ -589,6 +589,7 @@ Partial Public Class OEUpdtSLS_DXB
                             ' are split from the fractional rest.
                             mBeforeDotP = Math.Round(calcDiv(Convert.ToDouble(mQty), Convert.ToDouble(mPackSize)), 3)
                             mBeforeDotC = mBeforeDotP - Int(mBeforeDotP)
+                            mBeforeDotC = Math.Round(mBeforeDotC * mPackSize, 3)
                             mBeforeDotP = Int(mBeforeDotP)
                     End Select
                     ' Convert.ToInt32 on a Decimal rounds to the nearest integer, with halves

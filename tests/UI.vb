@@ -111,3 +111,21 @@ Module UI
         Assert.Equal("", exec_sql(dsnCompType, dsnCompStr, sSql, args))
     End Sub
 End Module
+
+Module Entry
+    ''' <summary>
+    ''' Enters and saves, through the window, a new document for C002: one line of 3 x IT001,
+    ''' cartage 100 and the Walk-in reference. Returns its number.
+    ''' </summary>
+    Function SaveNew(ByVal f As Form) As String
+        C(f, "cmdNew").PerformClick()
+        Type(C(f, "corrcode"), "C002")
+        C(f, "BAdd1").PerformClick()
+        Dim g As DataGridView = C(f, "DataGridView1")
+        Edit(g, 0, "locacode", "1") : Edit(g, 0, "itemcode", "IT001") : Edit(g, 0, "qty", "3")
+        Type(C(f, "cartcode"), "CART01") : Type(C(f, "cartamnt"), "100")
+        Answer(Sub() C(f, "h_reference").PerformClick(), Sub(d) CType(d, FindWind).cmdOK.PerformClick())
+        Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick()))
+        Return C(f, "vochno").Text
+    End Function
+End Module

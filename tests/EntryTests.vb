@@ -1,0 +1,106 @@
+''' <summary>
+''' The entry jobs of both invoice windows, driven through their controls.
+''' </summary>
+Public Class EntryTests
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub NewSavesTheInvoiceWithLinesAndPostings(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Try
+            C(f, "cmdNew").PerformClick()
+            Assert.Equal("**NEW**", C(f, "vochno").Text)
+            Type(C(f, "corrcode"), "C002")
+            Assert.Equal("Bilal Stores", C(f, "prtyname").Text)
+            Assert.Equal("03219876543", C(f, "telno").Text)
+            C(f, "BAdd1").PerformClick()
+            Dim g As DataGridView = C(f, "DataGridView1")
+            Edit(g, 0, "locacode", "1") : Edit(g, 0, "itemcode", "IT001")
+            Assert.Equal("Basin Mixer", g.Rows(0).Cells("itemdesc").Value)
+            Assert.Equal(1500.0, Val(g.Rows(0).Cells("rate").Value))
+            Edit(g, 0, "qty", "3")
+            Assert.Equal(4500.0, Val(g.Rows(0).Cells("amount").Value))
+            Assert.Equal(765.0, Val(g.Rows(0).Cells("staxamnt").Value))
+            Type(C(f, "cartcode"), "CART01") : Type(C(f, "cartamnt"), "100")
+            Answer(Sub() C(f, "h_reference").PerformClick(), Sub(d) CType(d, FindWind).cmdOK.PerformClick())
+            Assert.Equal("Walk-in", C(f, "reference").Text)
+            Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick()))
+            Dim sNo As String = C(f, "vochno").Text
+            Assert.Matches("^\d{8}$", sNo)
+            Assert.Equal(5365.0, Val(C(f, "InvcAmnt").Text))
+            Assert.Equal(5365.0, Val(Rows("select InvcAmnt from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0)))
+            Assert.Equal(1, Rows("select * from ictran where vochtype='SLS' and vochno=@p0", sNo).Rows.Count)
+            Dim gl As DataTable = Rows("select acctcode,dramount,cramount from gltran where vochtype='SLS' and vochno=@p0 order by tranno", sNo)
+            Assert.Equal({"C002", "CART01", "STX01", "SAL01"}, gl.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+            Assert.Equal(5365.0, gl.Compute("sum(dramount)", ""))
+            Assert.Equal(5365.0, gl.Compute("sum(cramount)", ""))
+            Assert.Equal(4500.0, gl.Rows(3)("cramount"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub EditUndoAndCopy(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Try
+            Dim sNo As String = SaveNew(f)
+            C(f, "cmdEdt").PerformClick()
+            C(f, "remarks").Text = "Changed once"
+            C(f, "cmdSav").PerformClick()
+            Assert.Equal("Changed once", Rows("select remarks from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+            C(f, "cmdEdt").PerformClick()
+            C(f, "remarks").Text = "Not kept"
+            C(f, "cmdRev").PerformClick()
+            Assert.Equal("Changed once", C(f, "remarks").Text)
+            Assert.False(C(f, "cmdSav").Enabled)
+            C(f, "cmdCopy").PerformClick()
+            Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick()))
+            Dim sCopy As String = C(f, "vochno").Text
+            Assert.True(sCopy > sNo)
+            Assert.Equal(5365.0, Val(Rows("select InvcAmnt from glmast where vochtype='SLS' and vochno=@p0", sCopy).Rows(0)(0)))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub PrevAndNextWalkTheSavedVouchers(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Try
+            Dim sNo As String = SaveNew(f)
+            C(f, "cmdPrev").PerformClick()
+            Dim sPrev As String = C(f, "vochno").Text
+            Assert.True(sPrev < sNo)
+            Assert.Equal(Rows("select max(vochno) from glmast where vochtype='SLS' and vochno<@p0", sNo).Rows(0)(0), sPrev)
+            C(f, "cmdNext").PerformClick()
+            Assert.Equal(sNo, C(f, "vochno").Text)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub DeleteCancelsUnlessPaidOrPosted(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Try
+            C(f, "cmdNext").PerformClick()
+            Assert.Equal({"Payment exist, first remove Payments, Document cannot be cancelled/deleted"}, Answer(Sub() C(f, "cmdDel").PerformClick()))
+            Dim sNo As String = SaveNew(f)
+            Assert.Equal({"Are You Sure, Cancel this document ?"}, Answer(Sub() C(f, "cmdDel").PerformClick(), No))
+            Assert.Equal({"Are You Sure, Cancel this document ?", "Document Cancelled Seccessfully!"}, Answer(Sub() C(f, "cmdDel").PerformClick(), Yes))
+            Assert.Equal(1, Rows("select iscancel from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+            Assert.Equal(1, Rows("select iscancel from ictran where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+            Assert.Equal(0, Rows("select * from gltran where vochtype='SLS' and vochno=@p0", sNo).Rows.Count)
+            Assert.Equal("", C(f, "vochno").Text)
+            sNo = SaveNew(f)
+            Sql("update adsetup set postdate=@p0", Format(Today, "yyyy-MM-dd"))
+            Try
+                Assert.Equal({"Cannot delete transactions in Posted Period"}, Answer(Sub() C(f, "cmdDel").PerformClick()))
+            Finally
+                Sql("update adsetup set postdate='2020-12-31'")
+            End Try
+            Assert.Equal(0, Rows("select iscancel from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+End Class
