@@ -12,7 +12,7 @@ Module HelpModule
     ''' Returns the picked value, or "" when the dialog was cancelled.
     ''' </summary>
     Public Function HelpShow(ByVal sKey As String, ByVal sFormName As String, ByVal sSeed As String, ByVal sRetuCol As String, ByVal sBranch As Object, ByVal sExtra As String) As String
-        Dim frm As Object, sType As String = sSeed, iBranch As Integer = Val(sBranch & "")
+        Dim frm As Form, sType As String = sSeed, iBranch As Integer = Val(sBranch & "")
         sHelpSele = False : sHelpText = "" : sHelpRetuCol = sRetuCol : sHelpCurrValu = sSeed
         sHelpQuery2 = "" : sHelpCond2 = ""
         Select Case LCase(sKey)
@@ -27,8 +27,8 @@ Module HelpModule
                 Else
                     frm = New FindVoch
                 End If
-                If Not TypeOf frm Is FindVoch Then frm.vochtype.Text = sType
-                frm.brancode.Text = CStr(iBranch)
+                If Not TypeOf frm Is FindVoch Then frm.Controls.Find("vochtype", True)(0).Text = sType
+                frm.Controls.Find("brancode", True)(0).Text = CStr(iBranch)
             Case Else
                 Select Case LCase(sKey)
                     Case "acctcode"
@@ -65,10 +65,10 @@ Module HelpModule
     ''' Lists the receipts (CRV) or payments (CPV) of the branch made against a document.
     ''' </summary>
     Public Sub ShowSourceDoc(ByVal iBranch As Integer, ByVal sType As String, ByVal sDocNo As String)
-        Dim frm As Object = If(sType = "CPV", CType(New FindCPV, Form), New FindCRV)
-        frm.brancode.Text = CStr(iBranch)
-        frm.vochtype.Text = sType
-        frm.findrefdocno.Text = sDocNo
+        Dim frm As Form = If(sType = "CPV", CType(New FindCPV, Form), New FindCRV)
+        frm.Controls.Find("brancode", True)(0).Text = CStr(iBranch)
+        frm.Controls.Find("vochtype", True)(0).Text = sType
+        frm.Controls.Find("findrefdocno", True)(0).Text = sDocNo
         frm.ShowDialog()
         frm.Dispose()
     End Sub

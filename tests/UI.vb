@@ -54,7 +54,10 @@ Module UI
         t.Start()
         Try
             act()
-            Application.DoEvents()
+            Dim tEnd As Date = Now.AddMilliseconds(150)
+            Do While Now < tEnd
+                Application.DoEvents()
+            Loop
         Finally
             t.Dispose()
         End Try
@@ -91,6 +94,23 @@ Module UI
         box.FindForm().SelectNextControl(box, True, True, True, True)
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' Clicks, or with bDouble double-clicks, a grid cell as the mouse does.
+    ''' </summary>
+    Sub ClickCell(ByVal grid As DataGridView, ByVal iRow As Integer, ByVal sCol As String, Optional ByVal bDouble As Boolean = False)
+        Dim iCol As Integer = grid.Columns(sCol).Index
+        If grid.Rows(iRow).Cells(iCol).Visible Then grid.CurrentCell = grid.Rows(iRow).Cells(iCol)
+        grid.GetType().GetMethod(If(bDouble, "OnCellDoubleClick", "OnCellClick"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(iCol, iRow)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' The rows a grid lists, without its new-row line.
+    ''' </summary>
+    Function Lines(ByVal grid As DataGridView) As List(Of DataGridViewRow)
+        Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
+    End Function
 
     Sub Press(ByVal ctl As Control, ByVal key As Keys)
         ctl.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(key)})
