@@ -130,7 +130,8 @@ Public Class ShowHTMLRpt
             Try
                 Cursor = System.Windows.Forms.Cursors.WaitCursor
                 Dim builder = New StringBuilder()
-                Dim sr = New StringReader(WebBrowser1.DocumentText.ToString())
+                ' The PDF parser takes neither keyword font sizes nor a unit on the border attribute.
+                Dim sr = New StringReader(Replace(Replace(WebBrowser1.DocumentText.ToString(), "font-size:x-small;", "font-size:8pt;"), "border='1px'", "border='1'"))
                 Dim pdfFile As String = saveDoc.FileName()
 
                 Dim sw As New StringWriter()

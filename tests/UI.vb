@@ -7,7 +7,7 @@ Imports System.Reflection
 ''' answers to the dialogs they show.
 ''' </summary>
 Module UI
-    Private bStarted As Boolean
+    Private bStarted As Boolean, iDepth As Integer
     Public ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
     Public ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
     Public ReadOnly No As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.No
@@ -39,14 +39,16 @@ Module UI
     ''' run out. Returns the windows' texts (a message box's message).
     ''' </summary>
     Function Answer(ByVal act As Action, ByVal ParamArray replies() As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String), done As New List(Of Form)
+        Dim seen As New List(Of String), done As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         Dim t As New Timer With {.Interval = 30}
+        iDepth += 1
+        Dim iMine As Integer = iDepth
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.Modal AndAlso f.Visible AndAlso Not done.Contains(f) Then
+                                   If iMine = iDepth AndAlso f.Modal AndAlso f.Visible AndAlso Not done.Contains(f) Then
                                        done.Add(f)
                                        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       seen.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+                                       seen.Add(If(fi Is Nothing, If(f.Text = "", f.GetType().Name, f.Text), CStr(fi.GetValue(f))))
                                        If seen.Count <= replies.Length Then replies(seen.Count - 1)(f) Else Ok(f)
                                    End If
                                Next
@@ -60,6 +62,7 @@ Module UI
             Loop
         Finally
             t.Dispose()
+            iDepth -= 1
         End Try
         Return seen
     End Function
@@ -69,8 +72,9 @@ Module UI
     ''' </summary>
     Function SaveAs(ByVal sFile As String) As Action(Of Form)
         Return Sub(f)
-                   CType(f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FileDialog).FileName = sFile
-                   f.DialogResult = DialogResult.OK
+                   Dim dlg As FileDialog = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                   f.Controls.OfType(Of ComboBox).First(Function(b) b.Text = dlg.FileName).Text = sFile
+                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
                End Sub
     End Function
 
