@@ -44,6 +44,8 @@ Module UI
         iDepth += 1
         Dim iMine As Integer = iDepth
         AddHandler t.Tick, Sub()
+                               ' A dialog that pumps messages while it loads is answered once loaded.
+                               If New StackTrace().ToString().Contains("OnLoad") Then Exit Sub
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If iMine = iDepth AndAlso f.Modal AndAlso f.Visible AndAlso Not done.Contains(f) Then
                                        done.Add(f)
@@ -125,6 +127,23 @@ Module UI
     ''' </summary>
     Function C(ByVal f As Form, ByVal sName As String) As Object
         Return f.GetType().GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase).GetValue(f)
+    End Function
+
+    ''' <summary>
+    ''' Runs a stand-in of stubs/StandIns and waits until it listens on its port.
+    ''' </summary>
+    Function StandIn(ByVal ParamArray args() As String) As Process
+        Dim p As Process = Process.Start(New ProcessStartInfo("mono", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandIns.exe") & " " & Join(args, " ")) With {.UseShellExecute = False})
+        For i As Integer = 1 To 100
+            Try
+                Using tcp As New Net.Sockets.TcpClient("127.0.0.1", CInt(args(1)))
+                    Return p
+                End Using
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Return p
     End Function
 
     Function Rows(ByVal sSql As String, ByVal ParamArray args() As Object) As DataTable
