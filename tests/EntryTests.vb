@@ -27,12 +27,33 @@ Public Class EntryTests
             Assert.Matches("^\d{8}$", sNo)
             Assert.Equal(5365.0, Val(C(f, "InvcAmnt").Text))
             Assert.Equal(5365.0, Val(Rows("select InvcAmnt from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0)))
-            Assert.Equal(1, Rows("select * from ictran where vochtype='SLS' and vochno=@p0", sNo).Rows.Count)
+            Assert.Equal(800.0, Rows("select costrate from ictran where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
             Dim gl As DataTable = Rows("select acctcode,dramount,cramount from gltran where vochtype='SLS' and vochno=@p0 order by tranno", sNo)
             Assert.Equal({"C002", "CART01", "STX01", "SAL01"}, gl.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
             Assert.Equal(5365.0, gl.Compute("sum(dramount)", ""))
             Assert.Equal(5365.0, gl.Compute("sum(cramount)", ""))
             Assert.Equal(4500.0, gl.Rows(3)("cramount"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A return picked from the CSL invoice posts the party on the credit side.
+    ''' </summary>
+    <Fact>
+    Public Sub SalesReturnPostsTheOtherWay()
+        Dim f = Open("IXVOTIA", "SRT")
+        Try
+            C(f, "cmdNew").PerformClick()
+            Type(C(f, "corrcode"), "C002")
+            C(f, "squoteno").Text = "00000001"
+            C(f, "pickQuote").PerformClick()
+            Answer(Sub() C(f, "h_reference").PerformClick(), Sub(d) CType(d, FindWind).cmdOK.PerformClick())
+            Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick()))
+            Dim gl As DataTable = Rows("select acctcode,dramount,cramount from gltran where vochtype='SRT' and vochno=@p0 order by tranno", C(f, "vochno").Text)
+            Assert.Equal({"C002/0/1755", "STX01/255/0", "SAL01/1500/0"}, gl.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "/" & r(1) & "/" & r(2)).ToArray())
+            Assert.Equal(1, Rows("select drcrsign from ictran where vochtype='SRT' and vochno=@p0", C(f, "vochno").Text).Rows(0)(0))
         Finally
             f.Close()
         End Try

@@ -157,15 +157,23 @@ End Module
 
 Module Entry
     ''' <summary>
+    ''' Adds a grid row with Add-Row and types location 1, the item and the quantity into it.
+    ''' </summary>
+    Sub AddLine(ByVal f As Form, ByVal sItem As String, ByVal sQty As String)
+        C(f, "BAdd1").PerformClick()
+        Dim g As DataGridView = C(f, "DataGridView1")
+        Dim i As Integer = g.Rows.Count - 1
+        Edit(g, i, "locacode", "1") : Edit(g, i, "itemcode", sItem) : Edit(g, i, "qty", sQty)
+    End Sub
+
+    ''' <summary>
     ''' Enters and saves, through the window, a new document for C002: one line of 3 x IT001,
     ''' cartage 100 and the Walk-in reference. Returns its number.
     ''' </summary>
     Function SaveNew(ByVal f As Form) As String
         C(f, "cmdNew").PerformClick()
         Type(C(f, "corrcode"), "C002")
-        C(f, "BAdd1").PerformClick()
-        Dim g As DataGridView = C(f, "DataGridView1")
-        Edit(g, 0, "locacode", "1") : Edit(g, 0, "itemcode", "IT001") : Edit(g, 0, "qty", "3")
+        AddLine(f, "IT001", "3")
         Type(C(f, "cartcode"), "CART01") : Type(C(f, "cartamnt"), "100")
         Answer(Sub() C(f, "h_reference").PerformClick(), Sub(d) CType(d, FindWind).cmdOK.PerformClick())
         Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick()))
