@@ -12,12 +12,13 @@ Module HelpModule
     ''' Returns the picked value, or "" when the dialog was cancelled.
     ''' </summary>
     Public Function HelpShow(ByVal sKey As String, ByVal sFormName As String, ByVal sSeed As String, ByVal sRetuCol As String, ByVal sBranch As Object, ByVal sExtra As String) As String
-        Dim frm As Form, sType As String = sSeed, iBranch As Integer = Val(sBranch & "")
+        Dim frm As Form = Nothing, sType As String = sSeed, iBranch As Integer = Val(sBranch & "")
         sHelpSele = False : sHelpText = "" : sHelpRetuCol = sRetuCol : sHelpCurrValu = sSeed
         sHelpQuery2 = "" : sHelpCond2 = ""
         Select Case LCase(sKey)
             Case "vochno", "csl_sinvno", "squoteno"
                 If LCase(sKey) = "csl_sinvno" Then sType = "CSL"
+                sHelpCapt = "Documents (" & sType & ")"
                 If LCase(sKey) = "squoteno" Then
                     frm = New FindUnInvoiced
                 ElseIf sType = "CSL" Then
@@ -29,25 +30,22 @@ Module HelpModule
                 End If
                 If Not TypeOf frm Is FindVoch Then frm.Controls.Find("vochtype", True)(0).Text = sType
                 frm.Controls.Find("brancode", True)(0).Text = CStr(iBranch)
+            Case "acctcode"
+                SetHelp("Accounts", "select acctcode,acctdesc from glaccts" & sYearTag, "brancode=" & iBranch, "acctdesc")
+            Case "locacode"
+                SetHelp("Locations", "select locacode,locadesc from icloca" & sYearTag, "brancode=" & iBranch & " and (iscancel is null or iscancel<=0) and (inactive is null or inactive<=0)", "locadesc")
+            Case "itemcode", "refitemcode"
+                SetHelp("Items", "select " & LCase(sKey) & ",itemdesc from icitems" & sYearTag, "(iscancel is null or iscancel<=0) and (inactive is null or inactive<=0)", "itemdesc")
+            Case "unitcode"
+                SetHelp("Units", "select distinct pkngunit as unitcode,pkngunit as unitdesc from icitems" & sYearTag, "pkngunit<>''", "pkngunit")
+            Case "pctrcode"
+                SetHelp("Profit Centres", "select pctrcode,pctrdesc from glprofctrs", "(iscancel is null or iscancel<=0)", "pctrdesc")
+            Case "reference"
+                SetHelp("References", "select textcode,textdesc as refdesc from adtext", "texttype='REFERENCE'", "textdesc")
             Case Else
-                Select Case LCase(sKey)
-                    Case "acctcode"
-                        SetHelp("Accounts", "select acctcode,acctdesc from glaccts" & sYearTag, "brancode=" & iBranch, "acctdesc")
-                    Case "locacode"
-                        SetHelp("Locations", "select locacode,locadesc from icloca" & sYearTag, "brancode=" & iBranch & " and (iscancel is null or iscancel<=0) and (inactive is null or inactive<=0)", "locadesc")
-                    Case "itemcode", "refitemcode"
-                        SetHelp("Items", "select " & LCase(sKey) & ",itemdesc from icitems" & sYearTag, "(iscancel is null or iscancel<=0) and (inactive is null or inactive<=0)", "itemdesc")
-                    Case "unitcode"
-                        SetHelp("Units", "select distinct pkngunit as unitcode,pkngunit as unitdesc from icitems" & sYearTag, "pkngunit<>''", "pkngunit")
-                    Case "pctrcode"
-                        SetHelp("Profit Centres", "select pctrcode,pctrdesc from glprofctrs", "(iscancel is null or iscancel<=0)", "pctrdesc")
-                    Case "reference"
-                        SetHelp("References", "select textcode,textdesc as refdesc from adtext", "texttype='REFERENCE'", "textdesc")
-                    Case Else
-                        Return ""
-                End Select
-                frm = New FindWind
+                Return ""
         End Select
+        If frm Is Nothing Then frm = New FindWind
         frm.ShowDialog()
         frm.Dispose()
         Return IIf(sHelpSele, Trim(sHelpText), "")
