@@ -36,12 +36,12 @@ Public Class RuleTests
     ''' </summary>
     <Fact>
     Public Sub DiscountOverTheLimitStopsTheSave()
-        Sql("update adusers set editsaledisc=0")
-        Sql("insert into glmast(brancode,vochtype,vochno,vochdate,iscancel) values(1,'SQT','90000001',curdate(),0); " _
-            & "insert into ictran(brancode,vochtype,vochno,tranno,locacode,itemcode,qty,rate,amount,discpct,discamnt,staxpct,staxamnt,amtbcomm2,netamnt,iscancel) " _
-            & "values(1,'SQT','90000001',1,1,'IT001',2,1500,3000,15,450,0,0,2550,2550,0)")
         Dim f = Open("IXVOTIA")
         Try
+            Sql("update adusers set editsaledisc=0")
+            Sql("insert into glmast(brancode,vochtype,vochno,vochdate,iscancel) values(1,'SQT','90000001',curdate(),0); " _
+                & "insert into ictran(brancode,vochtype,vochno,tranno,locacode,itemcode,qty,rate,amount,discpct,discamnt,staxpct,staxamnt,amtbcomm2,netamnt,iscancel) " _
+                & "values(1,'SQT','90000001',1,1,'IT001',2,1500,3000,15,450,0,0,2550,2550,0)")
             C(f, "cmdNew").PerformClick()
             C(f, "squoteno").Text = "90000001"
             Assert.Contains("Sorry your discount exceeds limit percentage!", Answer(Sub() C(f, "pickQuote").PerformClick()))
