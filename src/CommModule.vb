@@ -104,6 +104,15 @@ Module CommModule
     End Sub
 
     ''' <summary>
+    ''' Adds a numbered grid row and moves to its location cell.
+    ''' </summary>
+    Sub AddSaleRow(ByVal grid As DataGridView)
+        Dim row As DataGridViewRow = grid.Rows(grid.Rows.Add())
+        row.Cells("serial").Value = grid.Rows.Count
+        grid.CurrentCell = row.Cells("locacode")
+    End Sub
+
+    ''' <summary>
     ''' The branch's salespersons (accounts with commission rates) as code and name.
     ''' </summary>
     Sub BindSalesPersons(ByVal combo As ComboBox, ByVal sBranch As String)

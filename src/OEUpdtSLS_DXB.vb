@@ -311,10 +311,7 @@ Partial Public Class OEUpdtSLS_DXB
     End Sub
 
     Private Sub BAdd1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BAdd1.Click
-        If AddMode < 1 Then Exit Sub
-        DataGridView1.Rows.Add()
-        DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("serial").Value = DataGridView1.Rows.Count
-        DataGridView1.CurrentCell = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("locacode")
+        If AddMode >= 1 Then AddSaleRow(DataGridView1)
     End Sub
 
     Private Sub BDel1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BDel1.Click
