@@ -59,8 +59,8 @@ Public Class FindCPV
         mFindQuery = mFindQuery & "from ((oemast" & sYearTag & " a "
         mFindQuery = mFindQuery & "left join glaccts" & sYearTag & " c on c.acctcode=a.corrcode and c.brancode=a.brancode) "
         ' Cancelled vouchers are excluded, so InvcAmnt is null when the return number has no live
-        ' CSL voucher in the branch.
-        mFindQuery = mFindQuery & "left join glmast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.vochtype='CSL' and d.vochno=a.refdocno) "
+        ' voucher of the slip's refdoctype in the branch.
+        mFindQuery = mFindQuery & "left join glmast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.vochtype=a.refdoctype and d.vochno=a.refdocno) "
         ' Val turns a blank or non-numeric branch code into 0.
         mFindQuery = mFindQuery & "where a.brancode=" & Val(brancode.Text) & " and a.doctype='" & vochtype.Text & "' "
         ' Users of type A or S see every date. Others see only slips from the last

@@ -65,7 +65,7 @@ Public Class FindCRV
         mFindQuery = mFindQuery + "left join glaccts" + sYearTag + " c on c.acctcode=a.corrcode and c.brancode=a.brancode) "
         ' The cancel filter sits in the join condition, not the where clause, so a receipt whose
         ' invoice is cancelled or missing still appears, with an empty InvcAmnt.
-        mFindQuery = mFindQuery + "left join glmast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.vochtype='CSL' and d.vochno=a.refdocno) "
+        mFindQuery = mFindQuery + "left join glmast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.vochtype=a.refdoctype and d.vochno=a.refdocno) "
         ' Val turns a non-numeric branch code into 0.
         mFindQuery = mFindQuery + "where a.brancode=" & Val(brancode.Text) & " " & _
                                   "and a.doctype='" & vochtype.Text.Replace("'", "''") & "' "

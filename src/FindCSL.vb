@@ -82,9 +82,9 @@ Public Class FindCSL
         mFindQuery = mFindQuery & "a.corrcode as CustomerCode,c.acctdesc as CustomerName,d.DocNo as ReceiptNo,a.InvcAmnt,a.TCollAmnt "
         mFindQuery = mFindQuery & "from ((glmast" & sYearTag & " a "
         mFindQuery = mFindQuery & "left join glaccts" & sYearTag & " c on c.acctcode=a.corrcode and c.brancode=a.brancode) "
-        ' Each invoice appears once per live CRV receipt whose refdocno matches it. Invoices
+        ' Each invoice appears once per live CRV receipt whose refdoctype and refdocno match it. Invoices
         ' without a receipt still show, with a null ReceiptNo.
-        mFindQuery = mFindQuery & "left join oemast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.doctype='CRV' and d.refdocno=a.vochno) "
+        mFindQuery = mFindQuery & "left join oemast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.doctype='CRV' and d.refdoctype=a.vochtype and d.refdocno=a.vochno) "
 
         ' Val turns non-numeric branch text into 0.
         mFindQuery = mFindQuery & "where a.brancode=" & Val(brancode.Text) & " and a.vochtype='" & vochtype.Text & "' "

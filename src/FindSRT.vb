@@ -82,7 +82,7 @@ Public Class FindSRT
         mFindQuery += "left join glaccts" + sYearTag + " c on c.acctcode=a.corrcode and c.brancode=a.brancode) "
         ' Only uncancelled CRV receipts that point back to this return are joined. A return with
         ' several such receipts appears once per receipt.
-        mFindQuery += "left join oemast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.doctype='CRV' and d.refdocno=a.vochno) "
+        mFindQuery += "left join oemast d on (d.iscancel is null or d.iscancel<=0) and d.brancode=a.brancode and d.doctype='CRV' and d.refdoctype=a.vochtype and d.refdocno=a.vochno) "
 
         ' The branch code is forced to a number, and quotes in the voucher type are doubled.
         mFindQuery &= "where a.brancode=" & Val(brancode.Text) & " and a.vochtype='" & Replace(vochtype.Text, "'", "''") & "' "

@@ -163,7 +163,7 @@ Partial Public Class OEUpdtSLS_DXB
         For n As Integer = 0 To dtTable.Rows.Count - 1
             ' The grid lists every branch and location. Only the row matching the current branch
             ' and location sets stockqty, and it stays 0 when none matches.
-            If dtTable.Rows(n).Item("brancode") = brancode.Text And dtTable.Rows(n).Item("locacode") = locacode.Text Then
+            If dtTable.Rows(n).Item("brancode") = brancode.Text And dtTable.Rows(n).Item("locacode") = Val(locacode.Text) Then
                 If IsDBNull(dtTable.Rows(n).Item("costqty")) Then
                 Else : stockqty.Text = Val(dtTable.Rows(n).Item("costqty"))
                 End If

@@ -248,7 +248,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         For i As Integer = 0 To dtStk.Rows.Count - 1
             ' Only the row for the form's branch and location fills stockqty. The grid still lists
             ' every location.
-            If dtStk.Rows(i).Item("brancode") = brancode.Text And dtStk.Rows(i).Item("locacode") = locacode.Text Then
+            If dtStk.Rows(i).Item("brancode") = brancode.Text And dtStk.Rows(i).Item("locacode") = Val(locacode.Text) Then
                 If IsDBNull(dtStk.Rows(i).Item("costqty")) Then
                     Continue For
                 Else

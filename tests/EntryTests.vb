@@ -13,7 +13,8 @@ Public Class EntryTests
             Assert.Equal("03219876543", C(f, "telno").Text)
             C(f, "BAdd1").PerformClick()
             Dim g As DataGridView = C(f, "DataGridView1")
-            Edit(g, 0, "locacode", "1") : Edit(g, 0, "itemcode", "IT001")
+            Edit(g, 0, "locacode", "1")
+            g.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
             Assert.Equal("Basin Mixer", g.Rows(0).Cells("itemdesc").Value)
             Assert.Equal(1500.0, Val(g.Rows(0).Cells("rate").Value))
             Edit(g, 0, "qty", "3")
@@ -120,6 +121,29 @@ Public Class EntryTests
                 Sql("update adsetup set postdate='2020-12-31'")
             End Try
             Assert.Equal(0, Rows("select iscancel from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An item typed on a line before its location is read with stock 0; the location typed then
+    ''' and a click on the line show its stock.
+    ''' </summary>
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub ItemBeforeLocationShowsNoStockUntilTheLocation(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Try
+            C(f, "cmdNew").PerformClick()
+            C(f, "BAdd1").PerformClick()
+            Dim g As DataGridView = C(f, "DataGridView1")
+            Edit(g, 0, "itemcode", "IT001")
+            Assert.Equal({"Basin Mixer", "1500", "0"}, {g.Rows(0).Cells("itemdesc").Value, CStr(g.Rows(0).Cells("rate").Value), C(f, "stockqty").Text})
+            Edit(g, 0, "locacode", "1")
+            g.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+            Dim stock = Rows("select sum(abs(qty)*drcrsign) from ictran where brancode=1 and locacode=1 and itemcode='IT001' and stcktran=1 and (iscancel is null or iscancel<=0) and vochdate<=curdate()").Rows(0)(0)
+            Assert.Equal(CDbl(stock), Val(C(f, "stockqty").Text))
+            Assert.True(f.Visible)
         Finally
             f.Close()
         End Try

@@ -110,6 +110,26 @@ Public Class LookupTests
     End Sub
 
     ''' <summary>
+    ''' The CSL lookup shows a receipt only when it names the CSL document: CSL 00000001 has none,
+    ''' though the receipt of SLS 00000001 carries the same number.
+    ''' </summary>
+    <Fact>
+    Public Sub CslLookupShowsOnlyTheCslDocumentsReceipt()
+        Dim f = Open("IXVOTIA", "SRT")
+        Try
+            C(f, "cmdNew").PerformClick()
+            Dim receipts As New List(Of String)
+            Answer(Sub() C(f, "h_squoteno").PerformClick(), Sub(d)
+                                                                receipts.AddRange(Lines(C(d, "FindGrid")).Where(Function(r) r.Cells("DocNo").Value = "00000001").Select(Function(r) CStr(r.Cells("ReceiptNo").FormattedValue)))
+                                                                d.Close()
+                                                            End Sub)
+            Assert.Equal({""}, receipts)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' FindIC lists the branch's documents of the type; INT lists every branch's.
     ''' </summary>
     <Fact>

@@ -29,18 +29,18 @@ Public Class ServiceTests
         End Try
     End Sub
 
-    <Theory, InlineData("IXVOTIA", "SLS", "FindCRV"), InlineData("DXB", "SLS", "FindCRV"), InlineData("IXVOTIA", "SRT", "FindCPV")>
-    Public Sub CollectionListsThePaymentsAgainstTheDocument(ByVal sWindow As String, ByVal sType As String, ByVal sDialog As String)
+    <Theory, InlineData("IXVOTIA", "SLS", "FindCRV", 25935), InlineData("DXB", "SLS", "FindCRV", 25935), InlineData("IXVOTIA", "SRT", "FindCPV", 1755)>
+    Public Sub CollectionListsThePaymentsAgainstTheDocument(ByVal sWindow As String, ByVal sType As String, ByVal sDialog As String, ByVal iAmount As Integer)
         Dim f = Open(sWindow, sType)
         Try
             C(f, "cmdNext").PerformClick()
             Dim docs As New List(Of String)
             Answer(Sub() C(f, "cmdColl").PerformClick(), Sub(d)
                                                              Assert.Equal(sDialog, d.GetType().Name)
-                                                             docs.AddRange(Lines(C(d, "FindGrid")).Select(Function(r) CStr(r.Cells("DocNo").Value & "/" & r.Cells("RefDocNo").Value)))
+                                                             docs.AddRange(Lines(C(d, "FindGrid")).Select(Function(r) CStr(r.Cells("DocNo").Value & "/" & r.Cells("RefDocNo").Value & "/" & r.Cells("InvcAmnt").Value)))
                                                              d.Close()
                                                          End Sub)
-            Assert.Equal({"00000001/00000001"}, docs)
+            Assert.Equal({"00000001/00000001/" & iAmount}, docs)
         Finally
             f.Close()
         End Try
