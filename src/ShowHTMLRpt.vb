@@ -147,6 +147,7 @@ Public Class ShowHTMLRpt
                 htmlparser.Parse(sr)
                 ' Close finishes the PDF before the existence check and success message.
                 pdfDoc.Close()
+                fs.Close()
                 Cursor = System.Windows.Forms.Cursors.Default
                 If System.IO.File.Exists(saveDoc.FileName) Then
                     MsgBox(saveDoc.FileName & " created successfully!")

@@ -21,7 +21,7 @@ Namespace Global.System.Windows.Forms
             End Get
             Set(ByVal value As String)
                 sHtml = value
-                Text = Net.WebUtility.HtmlDecode(Regex.Replace(Regex.Replace(value, "<(br|/tr|/p|/div)[^>]*>", vbCrLf, RegexOptions.IgnoreCase), "<style.*?</style>|<[^>]+>", " ", RegexOptions.IgnoreCase Or RegexOptions.Singleline))
+                Text = Net.WebUtility.HtmlDecode(Regex.Replace(Regex.Replace(value, "<(br|tr|/p|/div)[^>]*>", vbCrLf, RegexOptions.IgnoreCase), "<style.*?</style>|<[^>]+>", " ", RegexOptions.IgnoreCase Or RegexOptions.Singleline))
                 RaiseEvent DocumentCompleted(Me, New WebBrowserDocumentCompletedEventArgs(New Uri("about:blank")))
             End Set
         End Property
@@ -39,16 +39,23 @@ Namespace Global.System.Windows.Forms
         End Sub
 
         ''' <summary>
-        ''' A document that prints the shown text, as many lines a page as fit.
+        ''' A document that prints the shown text, each line wrapped to the page's width, as many lines
+        ''' a page as fit.
         ''' </summary>
         Private Function TextDocument() As PrintDocument
             Dim doc As New PrintDocument, iLine As Integer = 0
             AddHandler doc.BeginPrint, Sub() iLine = 0
             AddHandler doc.PrintPage, Sub(s As Object, e As PrintPageEventArgs)
-                                          Dim y As Single = e.MarginBounds.Top
-                                          Do While iLine < Lines.Length AndAlso y + Font.Height <= e.MarginBounds.Bottom
-                                              e.Graphics.DrawString(Lines(iLine), Font, Brushes.Black, e.MarginBounds.Left, y)
-                                              y += Font.Height : iLine += 1
+                                          ' Mono measures and places printed text in points, not in the page's hundredths of
+                                          ' an inch: k turns the margins into points on paper and leaves the preview as it is.
+                                          Dim k As Single = If(doc.PrintController.IsPreview, 1, 0.72F)
+                                          Dim m As New RectangleF(e.MarginBounds.Left * k, e.MarginBounds.Top * k, e.MarginBounds.Width * k, e.MarginBounds.Height * k)
+                                          Dim y As Single = m.Top
+                                          Do While iLine < Lines.Length
+                                              Dim h As Single = Math.Max(Font.Height, e.Graphics.MeasureString(Lines(iLine), Font, m.Width).Height)
+                                              If y + h > m.Bottom AndAlso y > m.Top Then Exit Do
+                                              e.Graphics.DrawString(Lines(iLine), Font, Brushes.Black, New RectangleF(m.Left, y, m.Width, 0))
+                                              y += h : iLine += 1
                                           Loop
                                           e.HasMorePages = iLine < Lines.Length
                                       End Sub

@@ -22,11 +22,13 @@ Module UI
     End Function
 
     ''' <summary>
-    ''' Opens a window the way the start does, with the database started for it.
+    ''' Opens a window the way the start does, with the database and the printer started for it.
     ''' </summary>
     Function Open(ByVal ParamArray args() As String) As Form
         If Not bStarted Then
-            Process.Start(New ProcessStartInfo("sh", IO.Path.Combine(Root(), "src", "db", "startdb")) With {.UseShellExecute = False}).WaitForExit()
+            For Each sScript In {IO.Path.Combine(Root(), "src", "db", "startdb"), IO.Path.Combine(Root(), "stubs", "printer")}
+                Process.Start(New ProcessStartInfo("sh", sScript) With {.UseShellExecute = False}).WaitForExit()
+            Next
             bStarted = True
         End If
         Dim frm As Form = OpenForm(args)
@@ -76,7 +78,8 @@ Module UI
         Return Sub(f)
                    Dim dlg As FileDialog = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                    f.Controls.OfType(Of ComboBox).First(Function(b) b.Text = dlg.FileName).Text = sFile
-                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                   ' Clicked after this reply returns, so that an overwrite question is answered too.
+                   f.BeginInvoke(New Action(AddressOf f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick))
                End Sub
     End Function
 
