@@ -41,6 +41,8 @@ INSERT INTO ictran (brancode, vochtype, vochno, tranno, vochdate, locacode, item
 INSERT INTO ictran (brancode, vochtype, vochno, tranno, vochdate, locacode, itemcode, itemdesc, brandcode, baseunit, pkngunit, qty, qtyc, qtyp, rate, amount, discpct, discamnt, staxpct, staxamnt, amtbcomm2, commamnt2, netamnt, stcktran, drcrsign, sign, trantype, iscancel) VALUES
  (1,'SQT','00000001',1,CURDATE()-INTERVAL 3 DAY,1,'IT001','Basin Mixer','B01','PCS','PCS',1,0,1,1500,1500,0,0,17,255,1755,0,1755,0,0,0,'ITEMS',0),
  (1,'SQT','00000001',2,CURDATE()-INTERVAL 3 DAY,1,'IT003','Floor Tile 60x60','B02','SQM','SQM',2.88,2,0,1200,3456,0,0,17,588,4044,0,4044,0,0,0,'ITEMS',0);
+INSERT INTO wmstran (brancode, vochtype, vochno, tranno, vochdate, locacode, itemcode, itemdesc, qty, rate, amount, discamnt, staxamnt, netamnt, iscancel) VALUES
+ (1,'SLS','00000001',1,CURDATE()-INTERVAL 40 DAY,1,'IT001','Basin Mixer',2,1500,3000,0,510,3510,0);
 INSERT INTO gltran (brancode, vochtype, vochno, tranno, vochdate, acctcode, acctdesc, dramount, cramount, iscancel) VALUES
  (1,'SLS','00000001',1,CURDATE()-INTERVAL 40 DAY,'C001','Ahmed Traders',25935,0,0),
  (1,'SLS','00000001',2,CURDATE()-INTERVAL 40 DAY,'CART01','Cartage Income',0,200,0),
