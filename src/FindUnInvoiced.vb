@@ -125,7 +125,7 @@ Public Class FindUnInvoiced
             If Len(Trim(branddesc.Text)) > 0 Then
                 mFindQuery = mFindQuery & "and e.branddesc like '%" & QuoteSql(branddesc.Text) & "%' "
             End If
-            mFindQuery = mFindQuery & "and not exists(select top 1 x.vochno from glmast x where (x.iscancel is null or x.iscancel<=0) "
+            mFindQuery = mFindQuery & "and not exists(select top 1 x.vochno from glmast" & sYearTag & " x where (x.iscancel is null or x.iscancel<=0) "
             ' A purchase order stays listed only while no non-cancelled PUR document carries its
             ' number in porno.
             mFindQuery = mFindQuery & "and x.vochtype in('PUR') and x.porno=a.vochno "
@@ -174,7 +174,7 @@ Public Class FindUnInvoiced
             If Len(Trim(branddesc.Text)) > 0 Then
                 mFindQuery = mFindQuery & "and e.branddesc like '%" & QuoteSql(branddesc.Text) & "%' "
             End If
-            mFindQuery = mFindQuery & "and not exists(select top 1 x.vochno from glmast x where (x.iscancel is null or x.iscancel<=0) "
+            mFindQuery = mFindQuery & "and not exists(select top 1 x.vochno from glmast" & sYearTag & " x where (x.iscancel is null or x.iscancel<=0) "
             ' A quotation stays listed only while no non-cancelled SLS or CSL document carries its
             ' number in squoteno.
             mFindQuery = mFindQuery & "and x.vochtype in('SLS','CSL') and x.squoteno=a.vochno "

@@ -42,7 +42,11 @@ Public Class FindVoch
                 sHelpCond1 = sHelpCond1 & "and convert(varchar(8),a.vochdate,112)>='" & Format(date6, sdtqueryiso) & "' "
             End If
         End If
+        ' The typed search text filters this search too, as it does while typing.
         sHelpCond2 = ""
+        If Len(Trim(Me.TextBox1.Text)) > 0 Then
+            sHelpCond2 = " and ((a.acctdesc like '%" & QuoteSearchText(Me.TextBox1.Text) & "%') or (a.vochno like '%" & QuoteSearchText(Me.TextBox1.Text) & "%')) "
+        End If
         sHelpOrder = "a.vochdate,a.vochno"
         sHelpColName = "a.vochno"
 
@@ -65,9 +69,6 @@ Public Class FindVoch
 
         DataGridView1.DataSource = dtHelpData.DefaultView
         Call SetupGridView()
-        ' Clearing a non-empty search box raises TextChanged, which re-runs the filtered query
-        ' when Auto Refresh is on.
-        Me.TextBox1.Text = ""
         Me.TextBox2.Text = ""
         With DataGridView1
             If .Rows.Count <> 0 Then

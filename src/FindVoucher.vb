@@ -76,9 +76,6 @@ Public Class FindVoucher
         dtHelpData = getdata(dsnCompType, dsnCompStr, sHelpRSet)
         DataGridView1.DataSource = dtHelpData.DefaultView
         Call SetupGridView()
-        ' Clearing the box raises TextChanged, and with Auto Refresh on that runs one more search
-        ' with an empty filter.
-        TextBox1.Text = ""
         TextBox2.Text = ""
         With DataGridView1
             If .Rows.Count <> 0 Then
@@ -148,11 +145,15 @@ Public Class FindVoucher
                             TextBox2.Text = .Rows(e.RowIndex).Cells(1).Value
                         End If
                     End If
+                    ' The picked number is shown in the search box without searching again, which
+                    ' would replace the pick.
+                    RemoveHandler TextBox1.TextChanged, AddressOf TextBox1_TextChanged
                     If IsDBNull(.Rows(e.RowIndex).Cells(1).Value) Then
                         TextBox1.Text = ""
                     Else
                         TextBox1.Text = .Rows(e.RowIndex).Cells(1).Value
                     End If
+                    AddHandler TextBox1.TextChanged, AddressOf TextBox1_TextChanged
                 End With
             End If
         End If

@@ -38,7 +38,6 @@ Public Class FindWind
         ' Must run after DataSource is set, because it sizes Columns(0) and Columns(1). The result
         ' set needs at least two columns.
         SetupGridView()
-        TextBox1.Text = ""
         TextBox2.Text = ""
         With DataGridView1
             ' With no rows nothing is preselected. Otherwise the first row's value is shown as the
@@ -193,22 +192,23 @@ Public Class FindWind
 
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
         ' Each keystroke rebuilds sHelpRSet from sHelpQuery, so no row limit applies to these
-        ' queries.
-        If AutoRefresh.Checked = True Then
-            'check column name 
-            If Len(Trim(TextBox1.Text)) <= 0 Then
-                sHelpCond2 = ""
-            Else
-                ' Quotes are doubled for the SQL literal, e.g. O'Brien becomes like '%O''Brien%'.
-                sHelpCond2 = " and (" & sHelpColName & " like '%" & Replace(Trim(TextBox1.Text), "'", "''") & "%') "
-            End If
+        ' queries. With Auto Refresh it runs at once, without it Find Now runs it.
+        'check column name 
+        If Len(Trim(TextBox1.Text)) <= 0 Then
+            sHelpCond2 = ""
+        Else
+            ' Quotes are doubled for the SQL literal, e.g. O'Brien becomes like '%O''Brien%'.
+            sHelpCond2 = " and (" & sHelpColName & " like '%" & Replace(Trim(TextBox1.Text), "'", "''") & "%') "
+        End If
 
-            sHelpRSet = sHelpQuery
-            If Len(Trim(sHelpCond1)) <> 0 Or Len(Trim(sHelpCond2)) <> 0 Then
-                sHelpRSet = sHelpRSet & " where " & sHelpCond1 & " " & sHelpCond2
-            End If
-            ' The order by clause always follows sHelpQuery2, so sHelpOrder must never be empty.
-            sHelpRSet = sHelpRSet & " " & sHelpQuery2 & " order by " & sHelpOrder
+        sHelpRSet = sHelpQuery
+        If Len(Trim(sHelpCond1)) <> 0 Or Len(Trim(sHelpCond2)) <> 0 Then
+            ' With no base condition, 1=1 stands before the search's "and".
+            sHelpRSet = sHelpRSet & " where " & If(Len(Trim(sHelpCond1)) = 0, "1=1", sHelpCond1) & " " & sHelpCond2
+        End If
+        ' The order by clause always follows sHelpQuery2, so sHelpOrder must never be empty.
+        sHelpRSet = sHelpRSet & " " & sHelpQuery2 & " order by " & sHelpOrder
+        If AutoRefresh.Checked = True Then
             dtFindHelpData = New DataTable("HelpData")
             dtFindHelpData = getdata(dsnCompType, dsnCompStr, sHelpRSet)
             DataGridView1.DataSource = dtFindHelpData.DefaultView()

@@ -155,6 +155,8 @@ Module WebDBFunctions
             reply = ex.Message
         End Try
         Application.DoEvents()
+        ' A request that could not be sent is reported as such, not parsed as a reply.
+        If iii > 0 Then sDBFErr = 1 : sDBFErrMsg = reply : Return dTable
 
         'Sending Web Request.
         If iii <= 0 Then
@@ -176,8 +178,8 @@ Module WebDBFunctions
         dset = New DataSet
         dset.ReadXml(sr)
 
-        ' Any further tables in the reply are dropped.
-        dTable = dset.Tables(0)
+        ' Any further tables in the reply are dropped; a reply with no table gives an empty one.
+        If dset.Tables.Count > 0 Then dTable = dset.Tables(0)
 
         Return dTable
 

@@ -178,6 +178,53 @@ Public Class LookupTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The Find dialogs search on the typed text with Auto Refresh and through Find Now without it,
+    ''' keep the text, and return the row that a double-click picks.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchTextFiltersAndThePickIsKept()
+        Open("IXVOTIA").Close()
+        Dim bAuto As Boolean = sFindAutoRefr
+        Dim described = Sub(g As DataGridView, iCol As Integer, sText As String)
+                            Assert.NotEmpty(Lines(g))
+                            Assert.All(Lines(g), Sub(r) Assert.Contains(sText, CStr(r.Cells(iCol).Value)))
+                        End Sub
+        Try
+            sFindAutoRefr = True : sHelpCurrValu = "SLS" : sHelpQuery2 = ""
+            Dim fv As New FindVoucher
+            VoucherRows(fv)
+            fv.TextBox1.Text = "Ahmed"
+            described(fv.DataGridView1, 3, "Ahmed")
+            Assert.Equal("Ahmed", fv.TextBox1.Text)
+            Dim sPicked As String = fv.DataGridView1.Rows(0).Cells(1).Value
+            ClickCell(fv.DataGridView1, 0, fv.DataGridView1.Columns(0).Name, True)
+            Assert.Equal(sPicked, sHelpText)
+            sHelpQuery = "select acctcode,acctdesc from glaccts" : sHelpCond1 = "" : sHelpColName = "acctdesc" : sHelpOrder = "acctdesc"
+            For Each bAutoRefr In {True, False}
+                sFindAutoRefr = bAutoRefr
+                sHelpRSet = sHelpQuery & " order by " & sHelpOrder
+                Dim w As New FindWind
+                w.Show() : Application.DoEvents()
+                w.TextBox1.Text = "Traders"
+                w.FindNow.PerformClick()
+                described(w.DataGridView1, 1, "Traders")
+                Assert.Equal("Traders", w.TextBox1.Text)
+                w.Close()
+            Next
+            Dim fc As New FindVoch
+            fc.brancode.Text = "1"
+            fc.Show() : Application.DoEvents()
+            fc.TextBox1.Text = "Ahmed"
+            fc.FindNow.PerformClick()
+            described(fc.DataGridView1, 3, "Ahmed")
+            Assert.Equal("Ahmed", fc.TextBox1.Text)
+            fc.Close()
+        Finally
+            sFindAutoRefr = bAuto
+        End Try
+    End Sub
+
     Private Shared Function Listed(ByVal frm As Form, ByVal sBranch As String, ByVal sType As String) As List(Of DataGridViewRow)
         C(frm, "brancode").Text = sBranch : C(frm, "vochtype").Text = sType
         frm.Show() : Application.DoEvents()
