@@ -25,7 +25,7 @@ Module CommModule
     End Function
 
     Function GetItems(ByVal sItemCode As String) As DataTable
-        Return getdata(dsnCompType, dsnCompStr, "select * from icitems where itemcode=@p0", sItemCode & "")
+        Return getdata(dsnCompType, dsnCompStr, "select * from icitems" & sYearTag & " where itemcode=@p0", sItemCode & "")
     End Function
 
     ''' <summary>
@@ -33,7 +33,7 @@ Module CommModule
     ''' 0 when there is none.
     ''' </summary>
     Function GetCostRate(ByVal iBranch As Integer, ByVal sItemCode As String, ByVal sType As String, ByVal sNo As String) As Double
-        Return Val(getitem(dsnCompType, dsnCompStr, "select sum(costamnt)/sum(costqty) from ictran where brancode=@p0 and itemcode=@p1 " _
+        Return Val(getitem(dsnCompType, dsnCompStr, "select sum(costamnt)/sum(costqty) from ictran" & sYearTag & " where brancode=@p0 and itemcode=@p1 " _
             & "and drcrsign=1 and stcktran=1 and (iscancel is null or iscancel<=0) and not (vochtype=@p2 and vochno=@p3)", iBranch, sItemCode, sType, sNo))
     End Function
 
@@ -61,8 +61,8 @@ Module CommModule
     ''' </summary>
     Sub GenrGLLink(ByVal sBranch As String, ByVal sType As String, ByVal sNo As String)
         RemoveGLLink(sBranch, sType, sNo)
-        Dim h As DataTable = getdata(dsnCompType, dsnCompStr, "select a.*,s.salesacct,s.staxacct,(select sum(staxamnt) from ictran t where t.brancode=a.brancode " _
-            & "and t.vochtype=a.vochtype and t.vochno=a.vochno and (t.iscancel is null or t.iscancel<=0)) as taxamnt from glmast a left join adsetup s on s.brancode=a.brancode " _
+        Dim h As DataTable = getdata(dsnCompType, dsnCompStr, "select a.*,s.salesacct,s.staxacct,(select sum(staxamnt) from ictran" & sYearTag & " t where t.brancode=a.brancode " _
+            & "and t.vochtype=a.vochtype and t.vochno=a.vochno and (t.iscancel is null or t.iscancel<=0)) as taxamnt from glmast" & sYearTag & " a left join adsetup s on s.brancode=a.brancode " _
             & "where a.brancode=@p0 and a.vochtype=@p1 and a.vochno=@p2", Val(sBranch), sType, sNo)
         If h.Rows.Count <= 0 Then Exit Sub
         Dim r As DataRow = h.Rows(0), sign As Integer = IIf(sType = "SRT", -1, 1), rest As Double = Val(r!InvcAmnt & "")
@@ -70,8 +70,8 @@ Module CommModule
         Dim post = Sub(acct As Object, amnt As Double)
                        If Len(Trim(acct & "")) = 0 Or amnt = 0 Then Exit Sub
                        tranno += 1
-                       exec_sql(dsnCompType, dsnCompStr, "insert into gltran(brancode,vochtype,vochno,tranno,vochdate,acctcode,acctdesc,dramount,cramount,iscancel) " _
-                           & "select @p0,@p1,@p2,@p3,@p4,@p5,(select max(acctdesc) from glaccts where brancode=@p0 and acctcode=@p5),@p6,@p7,0",
+                       exec_sql(dsnCompType, dsnCompStr, "insert into gltran" & sYearTag & "(brancode,vochtype,vochno,tranno,vochdate,acctcode,acctdesc,dramount,cramount,iscancel) " _
+                           & "select @p0,@p1,@p2,@p3,@p4,@p5,(select max(acctdesc) from glaccts" & sYearTag & " where brancode=@p0 and acctcode=@p5),@p6,@p7,0",
                            Val(sBranch), sType, sNo, tranno, r!vochdate, Trim(acct), Math.Max(amnt, 0), Math.Max(-amnt, 0))
                    End Sub
         post(r!corrcode, sign * rest)
@@ -84,7 +84,7 @@ Module CommModule
     End Sub
 
     Sub RemoveGLLink(ByVal sBranch As String, ByVal sType As String, ByVal sNo As String)
-        exec_sql(dsnCompType, dsnCompStr, "delete from gltran where brancode=@p0 and vochtype=@p1 and vochno=@p2", Val(sBranch), sType, sNo)
+        exec_sql(dsnCompType, dsnCompStr, "delete from gltran" & sYearTag & " where brancode=@p0 and vochtype=@p1 and vochno=@p2", Val(sBranch), sType, sNo)
     End Sub
 
     ''' <summary>

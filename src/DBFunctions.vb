@@ -54,8 +54,8 @@ Module DBFunctions
         Return CStr(dt.Rows(0).Item(0))
     End Function
 
-    Function check_tranexist(ByVal sType As String, ByVal sConn As String, ByVal sTable As String, ByVal sWhere As String) As Boolean
-        Return getdata(sType, sConn, "select 1 from " & sTable & " where " & sWhere).Rows.Count > 0
+    Function check_tranexist(ByVal sType As String, ByVal sConn As String, ByVal sTable As String, ByVal sWhere As String, ByVal ParamArray args() As Object) As Boolean
+        Return getdata(sType, sConn, "select 1 from " & sTable & " where " & sWhere, args).Rows.Count > 0
     End Function
 
     Private Sub AddArgs(ByVal cmd As MySqlCommand, ByVal args() As Object)

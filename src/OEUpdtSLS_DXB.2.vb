@@ -79,7 +79,7 @@ Partial Public Class OEUpdtSLS_DXB
 
                     'initial form values yahn sy bharein
                     mQuery = "select a.* "
-                    mQuery = mQuery + "from glmast a "
+                    mQuery = mQuery + "from glmast" & sYearTag & " a "
                     ' Val turns a non-numeric branch into 0. Quoted values go through SqlText.
                     mQuery = mQuery + "where a.brancode=" & Val(brancode.Text) & " "
                     mQuery = mQuery + "and a.vochtype='" & SqlText(Trim(vochtype.Text)) & "' and a.vochno='" & SqlText(Trim(vochno.Text)) & "' "
@@ -89,7 +89,7 @@ Partial Public Class OEUpdtSLS_DXB
                     ' Only the first row is used. The ordering is on the same key as the filter.
                     If dt.Rows.Count >= 1 Then
                         'sub controls py data be refresh karein yahn sy
-                        isCancel.Visible = IIf(IsDBNull(dt.Rows(0).Item("iscancel")), False, IIf(dt.Rows(0).Item("iscancel") <= 0, False, True))
+                        isCancel.Visible = If(IsDBNull(dt.Rows(0).Item("iscancel")), False, IIf(dt.Rows(0).Item("iscancel") <= 0, False, True))
                         vochno.Text = IIf(IsDBNull(dt.Rows(0).Item("vochno")), "", dt.Rows(0).Item("vochno"))
                         vochdate.Value = Format(dt.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
                         squoteno.Text = IIf(IsDBNull(dt.Rows(0).Item("squoteno")), "", dt.Rows(0).Item("squoteno"))
@@ -175,7 +175,7 @@ Partial Public Class OEUpdtSLS_DXB
         End If
 
         mQuery = "select a.* "
-        mQuery = mQuery + "from ADDocsText a "
+        mQuery = mQuery + "from ADDocsText" & sYearTag & " a "
         mQuery = mQuery + "where a.brancode=" & Val(brancode.Text) & " "
         mQuery = mQuery + "and a.doctype='" & SqlText(Trim(vochtype.Text)) & "' and a.docno='" & SqlText(Trim(vochno.Text)) & "' "
         da = getdata(dsnCompType, dsnCompStr, mQuery)
@@ -190,7 +190,7 @@ Partial Public Class OEUpdtSLS_DXB
         ' This counts trimmed characters. For example, 120 characters shows "120 / 500".
         ntermsncond.Text = Len(Trim(termsncond.Text)) & " / 500"
         ' The amount collected against the document: CRV receipts, or CPV payments for SRT.
-        tcollamnt.Text = Val(getitem(dsnCompType, dsnCompStr, "select sum(ifnull(tcollamnt,0)*drcrsign)*-1 from oemast where (iscancel is null or iscancel<=0) " _
+        tcollamnt.Text = Val(getitem(dsnCompType, dsnCompStr, "select sum(ifnull(tcollamnt,0)*drcrsign)*-1 from oemast" & sYearTag & " where (iscancel is null or iscancel<=0) " _
             & "and doctype=@p0 and refbrancode=@p1 and refdoctype=@p2 and refdocno=@p3", IIf(vochtype.Text = "SRT", "CPV", "CRV"), Val(brancode.Text), Trim(vochtype.Text), Trim(vochno.Text)))
 
         PopulateDataGridView()

@@ -117,7 +117,7 @@ Partial Public Class OEUpdtSLS_DXB
             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & SqlText(vochtype.Text) & "',"
             mQuery = mQuery & "'" & SqlText(Trim(moldno)) & "',"
             mQuery = mQuery & "0,'','','" & sUserId & "',"
-            mQuery = mQuery & "'" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+            mQuery = mQuery & "'" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
             If Len(Trim(mErrMessage)) <= 0 Then
@@ -187,7 +187,7 @@ Partial Public Class OEUpdtSLS_DXB
             ' document makes it active again.
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
-            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
             mQuery = mQuery & "where vochtype='" & SqlText(vochtype.Text) & "' and vochno='" & SqlText(vochno.Text) & "' "
             mQuery = mQuery & "and brancode=" & Val(brancode.Text) & " "
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
@@ -205,13 +205,13 @@ Partial Public Class OEUpdtSLS_DXB
 
         If bRecExist = True Then
         Else
-            mQuery = "Insert Into addocstext(brancode,doctype,docno,doctime,iscancel,entruser,entrdttm) "
+            mQuery = "Insert Into addocstext" & sYearTag & "(brancode,doctype,docno,doctime,iscancel,entruser,entrdttm) "
             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & SqlText(vochtype.Text) & "',"
             mQuery = mQuery & "'" & SqlText(vochno.Text) & "',"
-            mQuery = mQuery & "" & Time2Sec(Format(Now, "hh:mm:ss")) & ","
+            mQuery = mQuery & "" & Time2Sec(Format(Now, "HH:mm:ss")) & ","
 
             mQuery = mQuery & "0,'" & sUserId & "',"
-            mQuery = mQuery & "'" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+            mQuery = mQuery & "'" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
             ' A failed insert is reported, but the save goes on; only the text update just below
@@ -230,7 +230,7 @@ Partial Public Class OEUpdtSLS_DXB
 
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
-            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' where "
+            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' where "
             mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and doctype='" & SqlText(vochtype.Text) & "' and docno='" & SqlText(vochno.Text) & "' "
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
             If Len(Trim(mErrMessage)) > 0 Then
@@ -296,12 +296,12 @@ Partial Public Class OEUpdtSLS_DXB
                     mbillcost = GetCostRate(Val(brancode.Text), mitem, vochtype.Text, vochno.Text)
                     If mbillcost <= 0 Then
                         Dim mcost As String = ""
-                        mcost = "select isnull(propcostrate,0) as propcostrate from icitems where itemcode='" & SqlText(mitem) & "' "
+                        mcost = "select isnull(propcostrate,0) as propcostrate from icitems" & sYearTag & " where itemcode='" & SqlText(mitem) & "' "
                         mbillcost = Val(getitem(dsnCompType, dsnCompStr, mcost))
                     End If
                     ' The item master's pkngunit is written to the line's baseunit column, while
                     ' the grid's own unit goes to pkngunit.
-                    mQuery = "select pkngunit from icitems where itemcode='" & SqlText(mitem) & "' "
+                    mQuery = "select pkngunit from icitems" & sYearTag & " where itemcode='" & SqlText(mitem) & "' "
                     mvalacthead = getitem(dsnCompType, dsnCompStr, mQuery)
 
                     mtranno = mtranno + 1
@@ -309,7 +309,7 @@ Partial Public Class OEUpdtSLS_DXB
                     ' Every line's insert is appended to one string, ending with "; ", and the
                     ' string is run as a single batch further down. Each value appended below must
                     ' follow the column list in exactly this order.
-                    mdocno = mdocno & "Insert Into ictran(brancode,vochtype,vochno,tranno,"
+                    mdocno = mdocno & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
                     mdocno = mdocno & "vochdate,locacode,itemcode,itemdesc,baseunit,pkngunit,"
                     mdocno = mdocno & "qty,qtyc,qtyp,freeqty,rate,curramnt,exrate,amount,"
                     mdocno = mdocno & "discpct,discamnt,staxpct,staxamnt,othramnt,"
@@ -467,7 +467,7 @@ Partial Public Class OEUpdtSLS_DXB
                     ' to active, the error and the whole batch text are shown, and the save stops
                     ' before the delete below.
                     If Len(Trim(mSaveQuery)) > 0 Then
-                        mQuery = "update ictran set iscancel=0 "
+                        mQuery = "update ictran" & sYearTag & " set iscancel=0 "
                         mQuery = mQuery & "Where brancode=" & Val(brancode.Text) & " and  vochtype='" & SqlText(vochtype.Text) & "' and vochno='" & SqlText(vochno.Text) & "' "
                         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                         If Len(Trim(mErrMessage)) > 0 Then

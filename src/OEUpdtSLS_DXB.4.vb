@@ -287,7 +287,7 @@ Partial Public Class OEUpdtSLS_DXB
         ' back to the field.
         If vochtype.Text = "SRT" Then
             mQuery = "select a.* "
-            mQuery = mQuery & "from glmast a "
+            mQuery = mQuery & "from glmast" & sYearTag & " a "
             ' A voucher counts as live when iscancel is NULL or not positive.
             mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
             mQuery = mQuery & "and a.brancode=" & Val(brancode.Text) & " "
@@ -302,7 +302,7 @@ Partial Public Class OEUpdtSLS_DXB
             ' For every other voucher type the reference must be a live sales quotation (SQT) in
             ' the same branch.
             mQuery = "select a.* "
-            mQuery = mQuery & "from glmast a "
+            mQuery = mQuery & "from glmast" & sYearTag & " a "
             mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
             mQuery = mQuery & "and a.brancode=" & Val(brancode.Text) & " "
             mQuery = mQuery & "and a.vochtype='SQT' and a.vochno='" & Replace(Trim(squoteno.Text), "'", "''") & "' "

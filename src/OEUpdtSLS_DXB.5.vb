@@ -23,9 +23,9 @@ Partial Public Class OEUpdtSLS_DXB
         ' Add the selected columns to the SELECT query
         i = 0
         mQuery = "select a.*,b.locadesc,c.itemdesc,c.refitemcode,c.pkngunit "
-        mQuery = mQuery + "from ((ictran a "
-        mQuery = mQuery + "left join icloca b on b.brancode=a.brancode and b.locacode=a.locacode) "
-        mQuery = mQuery + "left join icitems c on c.itemcode=a.itemcode) "
+        mQuery = mQuery + "from ((ictran" & sYearTag & " a "
+        mQuery = mQuery + "left join icloca" & sYearTag & " b on b.brancode=a.brancode and b.locacode=a.locacode) "
+        mQuery = mQuery + "left join icitems" & sYearTag & " c on c.itemcode=a.itemcode) "
         ' A non-numeric branch code becomes 0 through Val.
         mQuery = mQuery + "where a.brancode=" & Val(brancode.Text) & " "
         ' Single quotes are doubled so the typed value stays inside the quoted literal.

@@ -53,6 +53,7 @@ Partial Public Class OEUpdtSLS_DXB
                         ADPickDate_Renamed = New ADPickDate
                         With ADPickDate_Renamed
                             .ShowDialog()
+                            .Dispose()
                         End With
                         If SelectPickDate = True Then
                             ' The date is stored as an 8-digit year, month and day string, not as
@@ -688,6 +689,12 @@ Partial Public Class OEUpdtSLS_DXB
                     DataGridView1.CurrentRow.Cells("commamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("netamnt").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("commpct").Value), 100), 2)
                     'Amount
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "AMOUNT" Then
+                    ' A typed amount is kept, and the discount, tax, net and commission follow it.
+                    DataGridView1.CurrentRow.Cells("discamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("discpct").Value), 100), 0)
+                    DataGridView1.CurrentRow.Cells("staxamnt").Value = Math.Round((Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value)) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("staxpct").Value), 100), 2)
+                    DataGridView1.CurrentRow.Cells("amtbcomm2").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells("staxamnt").Value), 2)
+                    DataGridView1.CurrentRow.Cells("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amtbcomm2").Value) - Val(DataGridView1.CurrentRow.Cells("commamnt2").Value), 2)
+                    DataGridView1.CurrentRow.Cells("commamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("netamnt").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("commpct").Value), 100), 2)
                     'Disc Pct
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "DISCPCT" Then
                     DataGridView1.CurrentRow.Cells("discamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("discpct").Value), 100), 0)
@@ -732,8 +739,12 @@ Partial Public Class OEUpdtSLS_DXB
                     ' Here the limit applies only to brancode 1 and 2. Because discpct is tested
                     ' as well, a row whose existing percentage is already above the limit is reset
                     ' even when the typed amount is within it. A typed amount within the limit is
-                    ' kept as entered, and discpct, staxamnt and netamnt are not recalculated from
-                    ' it here.
+                    ' kept as entered; discpct is not recalculated from it, but the tax, net and
+                    ' commission follow it.
+                    DataGridView1.CurrentRow.Cells("staxamnt").Value = Math.Round((Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value)) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("staxpct").Value), 100), 2)
+                    DataGridView1.CurrentRow.Cells("amtbcomm2").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells("staxamnt").Value), 2)
+                    DataGridView1.CurrentRow.Cells("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amtbcomm2").Value) - Val(DataGridView1.CurrentRow.Cells("commamnt2").Value), 2)
+                    DataGridView1.CurrentRow.Cells("commamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("netamnt").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("commpct").Value), 100), 2)
                     If (Val(brancode.Text) = 1 Or Val(brancode.Text) = 2) And Val(DataGridView1.CurrentRow.Cells("discamnt").Value) > 0 And sRetailDiscLimit > 0 Then
                         Dim sDiscAmnt As Double
                         Dim sAmount As Double, sDiscLimit As Double

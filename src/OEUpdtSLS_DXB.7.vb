@@ -44,13 +44,14 @@ Partial Public Class OEUpdtSLS_DXB
             If Val(commamnt2.Text) <= 0 Then
                 DataGridView1.Rows(n).Cells("commamnt2").Value = 0
             Else
-                ' Each line gets its share of the commission rounded to 2 places. Example:
-                ' commission 10 over lines of 33.33, 33.33 and 33.34 gives a ratio of 0.1 and
-                ' shares of 3.33 each, so 0.01 stays unassigned.
+                ' Each line gets its share of the commission rounded to 2 places, and the last
+                ' line takes what is left. Example: commission 10 over lines of 33.33, 33.33 and
+                ' 33.34 gives a ratio of 0.1 and shares of 3.33, 3.33 and 3.34.
                 ldAmount1 = Math.Round(Val(DataGridView1.Rows(n).Cells("amtbcomm2").Value) * lCalMultiplr, 2)
                 ' The cap stops the last lines from taking more than what is left, so the running
                 ' remainder never goes below zero.
                 If ldAmount1 > lTotalAmount Then ldAmount1 = lTotalAmount
+                If n = DataGridView1.Rows.Count - 1 Then ldAmount1 = lTotalAmount
                 lTotalAmount = lTotalAmount - ldAmount1
                 DataGridView1.Rows(n).Cells("commamnt2").Value = ldAmount1
             End If

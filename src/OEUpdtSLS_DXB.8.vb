@@ -424,9 +424,8 @@ Partial Public Class OEUpdtSLS_DXB
                 Dim strItemImage As String
                 Dim MItemPictCode As String
 
-                ' Assigning the field to a String requires itempictcode to be non-null for every
-                ' row when pictures are shown.
-                MItemPictCode = dtTable.Rows(MRow)("itempictcode")
+                ' A null itempictcode (a line whose item is not in icitems) gives an empty code.
+                MItemPictCode = dtTable.Rows(MRow)("itempictcode") & ""
                 MItemPictCode = Replace(MItemPictCode, " ", "")
                 MItemPictCode = Replace(MItemPictCode, "/", "")
                 MItemPictCode = Replace(MItemPictCode, vbCrLf, "")
@@ -720,7 +719,7 @@ Partial Public Class OEUpdtSLS_DXB
         MCheqNo = ""
         MCardNo = ""
 
-        mQuery = "Select * from OEMast where "
+        mQuery = "Select * from OEMast" & sYearTag & " where "
         'Modified on 01-09-2023
         mQuery = mQuery & "(iscancel is null or iscancel<=0) and doctype='" & IIf(vochtype.Text = "SRT", "CPV", "CRV") & "' and "
         ' The branch is passed through Val as a number. The text values have single quotes doubled

@@ -298,9 +298,9 @@ Partial Public Class OEUpdtSLS_DXB
                             "update oemast" & sYearTag & " set " & sCanc & "refdoctype=@p1 and refdocno=@p2",
                             "update dmmast" & sYearTag & " set " & sCanc & "vochtype=@p1 and vochno=@p2",
                             "update addocstext" & sYearTag & " set " & sCanc & "doctype=@p1 and docno=@p2"}
-            If Len(mErrMessage) = 0 Then mErrMessage = exec_sql(dsnCompType, dsnCompStr, sQuery, Val(brancode.Text), vochtype.Text, vochno.Text, sUserId, Format(Now, "yyyy/MM/dd hh:mm"))
+            If Len(mErrMessage) = 0 Then mErrMessage = exec_sql(dsnCompType, dsnCompStr, sQuery, Val(brancode.Text), vochtype.Text, vochno.Text, sUserId, Format(Now, "yyyy/MM/dd HH:mm"))
         Next
-        RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
+        If Len(mErrMessage) = 0 Then RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
         If Len(Trim(mErrMessage)) > 0 Then
             txtMessage.Text = mErrMessage
             MsgBox("Cancellation Failed ...... " & Trim(mErrMessage)) : Exit Sub

@@ -66,7 +66,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                 ' contents.
                 If Len(Trim(vochno.Text)) <> 0 Then
                     mQuery = "select a.* "
-                    mQuery = mQuery & "from glmast a "
+                    mQuery = mQuery & "from glmast" & sYearTag & " a "
                     mQuery = mQuery & "where a.brancode=" & Val(brancode.Text) & " "
                     ' Single quotes are doubled so codes containing an apostrophe stay inside the
                     ' SQL literal. Val forces brancode to a number.
@@ -77,7 +77,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
                         ' A null or non-positive iscancel means the voucher is live. Only a
                         ' positive value shows the cancelled marker.
-                        isCancel.Visible = IIf(IsDBNull(dtTemp.Rows(0).Item("iscancel")) = True, False, IIf(dtTemp.Rows(0).Item("iscancel") <= 0, False, True))
+                        isCancel.Visible = If(IsDBNull(dtTemp.Rows(0).Item("iscancel")) = True, False, IIf(dtTemp.Rows(0).Item("iscancel") <= 0, False, True))
                         vochno.Text = IIf(IsDBNull(dtTemp.Rows(0).Item("vochno")) = True, "", dtTemp.Rows(0).Item("vochno"))
                         vochdate.Value = CDate(Format(dtTemp.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString)
                         squoteno.Text = IIf(IsDBNull(dtTemp.Rows(0).Item("squoteno")) = True, "", dtTemp.Rows(0).Item("squoteno"))
@@ -164,7 +164,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         ' Each receipt's tcollamnt is multiplied by drcrsign and the total is negated. For
         ' example, one row with 500 and drcrsign -1 gives 500 × -1 × -1 = 500. A sales return
         ' (SRT) sums CPV documents instead of CRV, and cancelled documents are left out.
-        mQuery = "Select sum(isnull(tcollamnt,0)*drcrsign)*-1 as tcollamnt from OEMast where "
+        mQuery = "Select sum(isnull(tcollamnt,0)*drcrsign)*-1 as tcollamnt from OEMast" & sYearTag & " where "
         mQuery &= "(iscancel is null or iscancel<=0) and doctype='" & IIf(vochtype.Text = "SRT", "CPV", "CRV") & "' and "
         mQuery &= "refbrancode=" & Val(brancode.Text) & " and refdoctype='" & Replace(Trim(vochtype.Text), "'", "''") & "' and refdocno='" & Replace(Trim(vochno.Text), "'", "''") & "' "
         dtTemp1 = getdata(dsnCompType, dsnCompStr, mQuery)

@@ -123,7 +123,7 @@ endlbl6:
                     mQuery = "Update glmast" + sYearTag + " set "
                     mQuery = mQuery + "iscancel=1,"
                     mQuery = mQuery + "cancuser='" & sUserId & "',"
-                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
                     mQuery = mQuery + "Where vochtype='" & MySqlHelper.EscapeString(vochtype.Text) & "' and vochno='" & MySqlHelper.EscapeString(vochno.Text) & "' and brancode=" & Val(brancode.Text) & " "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 End If
@@ -132,7 +132,7 @@ endlbl6:
                     mQuery = "Update oemast" + sYearTag + " set "
                     mQuery = mQuery + "iscancel=1,"
                     mQuery = mQuery + "cancuser='" & sUserId & "',"
-                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' where "
+                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' where "
                     ' Order records are matched by their reference to this document, not by their
                     ' own type and number.
                     mQuery = mQuery + "brancode=" & Val(brancode.Text) & " and refdoctype='" & MySqlHelper.EscapeString(vochtype.Text) & "' and refdocno='" & MySqlHelper.EscapeString(vochno.Text) & "' "
@@ -143,7 +143,7 @@ endlbl6:
                     mQuery = "Update dmmast" + sYearTag + " set "
                     mQuery = mQuery + "iscancel=1,"
                     mQuery = mQuery + "cancuser='" & sUserId & "',"
-                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' where "
+                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' where "
                     mQuery = mQuery + "brancode=" & Val(brancode.Text) & " and vochtype='" & MySqlHelper.EscapeString(vochtype.Text) & "' and vochno='" & MySqlHelper.EscapeString(vochno.Text) & "' "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 End If
@@ -152,7 +152,7 @@ endlbl6:
                     mQuery = "Update addocstext" + sYearTag + " Set "
                     mQuery = mQuery + "iscancel=1,"
                     mQuery = mQuery + "cancuser='" & sUserId & "',"
-                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' where "
+                    mQuery = mQuery + "cancdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' where "
                     mQuery = mQuery + "brancode=" & Val(brancode.Text) & " and doctype='" & MySqlHelper.EscapeString(vochtype.Text) & "' and docno='" & MySqlHelper.EscapeString(vochno.Text) & "' "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                     ' An error here is shown now and again in the failure message below.
@@ -160,8 +160,8 @@ endlbl6:
                         MsgBox(mErrMessage)
                     End If
                 End If
-                ' GL links are removed whether or not the updates above succeeded.
-                Call RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
+                ' GL links are removed only when the updates above succeeded.
+                If Len(Trim(mErrMessage)) <= 0 Then Call RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
                 If Len(Trim(mErrMessage)) > 0 Then
                     misErrors = misErrors + 1
                     txtMessage.Text = mErrMessage

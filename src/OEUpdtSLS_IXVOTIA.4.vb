@@ -59,6 +59,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                 If mCommamnt2 > mCommRateDist Then
                     mCommamnt2 = mCommRateDist
                 End If
+                If dr3 = DataGridView1.Rows.Count - 1 Then mCommamnt2 = mCommRateDist
 
                 mCommRateDist = mCommRateDist - mCommamnt2
 
@@ -183,9 +184,9 @@ Partial Public Class OEUpdtSLS_IXVOTIA
             mVoucherCode = ChckGLVno(vochdate.Value, vochtype.Text, brancode.Text)
         End If
 
-        mQuery = "brancode=" & Val(brancode.Text) & " and vochtype='" & Trim(vochtype.Text) & "' "
-        mQuery = mQuery & "and vochno='" & Trim(mVoucherCode) & "' "
-        Dim bRecExist As Boolean = check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag & "", mQuery)
+        mQuery = "brancode=" & Val(brancode.Text) & " and vochtype=@p0 "
+        mQuery = mQuery & "and vochno=@p1 "
+        Dim bRecExist As Boolean = check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag & "", mQuery, Trim(vochtype.Text), Trim(mVoucherCode))
 
         If bRecExist = True Then
             If CurRec > 0 Then
@@ -195,12 +196,12 @@ Partial Public Class OEUpdtSLS_IXVOTIA
             End If
         Else
             mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,iscancel,cancuser,cancdttm,entruser,entrdttm) "
-            mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "',"
-            mQuery = mQuery & "'" & Trim(mVoucherCode) & "',"
-            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+            mQuery = mQuery & "Values(" & Val(brancode.Text) & ",@p0,"
+            mQuery = mQuery & "@p1,"
+            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, Trim(mVoucherCode))
             If Len(Trim(mErrMessage)) <= 0 Then
                 vochno.Text = Trim(mVoucherCode)
                 CurRec = vbNull
@@ -253,10 +254,10 @@ Partial Public Class OEUpdtSLS_IXVOTIA
             mQuery = mQuery & "remarks='" & Trim(Replace(remarks.Text, "'", "")) & "',"
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
-            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
-            mQuery = mQuery & "where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
+            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
+            mQuery = mQuery & "where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -273,8 +274,8 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "update ictran" & sYearTag & " set iscancel=1 "
-            mQuery = mQuery & "Where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "Where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -312,15 +313,15 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
                 If vCostRate <= 0 Then
                     Dim sgetstr As String = ""
-                    sgetstr = "select isnull(propcostrate,0) as propcostrate from icitems where itemcode='" & QuoteSqlText(sItemCode) & "' "
+                    sgetstr = "select isnull(propcostrate,0) as propcostrate from icitems" & sYearTag & " where itemcode='" & QuoteSqlText(sItemCode) & "' "
                     vCostRate = Val(getitem(dsnCompType, dsnCompStr, sgetstr))
                 End If
 
-                mQuery = "select pkngunit from icitems where itemcode='" & QuoteSqlText(sItemCode) & "' "
+                mQuery = "select pkngunit from icitems" & sYearTag & " where itemcode='" & QuoteSqlText(sItemCode) & "' "
                 vunit = getitem(dsnCompType, dsnCompStr, mQuery)
 
                 mtranno = mtranno + 1
-                iStr = iStr + "Insert Into ictran(brancode,vochtype,vochno,tranno,"
+                iStr = iStr + "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
                 iStr = iStr + "vochdate,locacode,itemcode,itemdesc,baseunit,pkngunit,"
                 iStr = iStr + "qty,qtyc,qtyp,freeqty,rate,curramnt,exrate,amount,"
                 iStr = iStr + "discpct,discamnt,staxpct,staxamnt,othramnt,"
@@ -331,7 +332,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                 iStr = iStr + "pctrcode,pctrdesc,"
                 iStr = iStr + "sign,consqty,balqty,"
                 iStr = iStr + "trantype,iscancel) "
-                iStr = iStr + "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "','" & vochno.Text & "'," & mtranno & ","
+                iStr = iStr + "Values(" & Val(brancode.Text) & ",@p0,@p1," & mtranno & ","
                 iStr = iStr + "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString() & "',"
 
                 If IsDBNull(DataGridView1.Rows(dr).Cells("locacode").Value) Then
@@ -477,12 +478,12 @@ skipitem:
         If Len(Trim(mErrMessage)) <= 0 Then
             If Len(iStr) > 0 Then
                 Dim iStrErMesg As String = ""
-                iStrErMesg = exec_sql(dsnCompType, dsnCompStr, iStr)
+                iStrErMesg = exec_sql(dsnCompType, dsnCompStr, iStr, vochtype.Text, vochno.Text)
                 If Len(Trim(iStrErMesg)) > 0 Then
 
-                    mQuery = "update ictran set iscancel=0 "
-                    mQuery = mQuery & "Where brancode=" & Val(brancode.Text) & " and  vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                    mQuery = "update ictran" & sYearTag & " set iscancel=0 "
+                    mQuery = mQuery & "Where brancode=" & Val(brancode.Text) & " and  vochtype=@p0 and vochno=@p1 "
+                    mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
                     If Len(Trim(mErrMessage)) > 0 Then
                         MsgBox(mQuery & " - " & mErrMessage)
                         Exit Sub
@@ -495,8 +496,8 @@ skipitem:
         End If
 
         If Len(Trim(mErrMessage)) <= 0 Then
-            mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -506,8 +507,8 @@ skipitem:
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "update ictran" & sYearTag & " set commpct=0,commamnt=0,brandcode=(select top 1 x.brandcode from "
             mQuery = mQuery & "icitems" & sYearTag & " x where x.itemcode=ictran" & sYearTag & ".itemcode) "
-            mQuery = mQuery & "where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -516,8 +517,8 @@ skipitem:
             mQuery = "update ictran" & sYearTag & " set commpct=(select top 1 a.commpct "
             mQuery = mQuery & "from glspercomm" & sYearTag & " a where a.spercode='" & QuoteSqlText(spercode.Text) & "' and "
             mQuery = mQuery & "a.brancode=" & Val(brancode.Text) & " and a.brandcode=ictran" & sYearTag & ".brandcode) "
-            mQuery = mQuery & "where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -525,8 +526,8 @@ skipitem:
 
             mQuery = "update ictran" & sYearTag & " set commamnt = round(isnull(netamnt,0)*(isnull(commpct,0)/100),2) "
             mQuery = mQuery & "where isnull(commpct,0)<>0 and isnull(netamnt,0)<>0 "
-            mQuery = mQuery & "and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "and vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -535,9 +536,9 @@ skipitem:
             tcommamnt.Text = 0
             'Get Commission
             mQuery = "select sum(isnull(commamnt,0)) as commamnt from ictran" & sYearTag & " "
-            mQuery = mQuery & "where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
+            mQuery = mQuery & "where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
             Dim dt As DataTable
-            dt = getdata(dsnCompType, dsnCompStr, mQuery)
+            dt = getdata(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
 
             If dt.Rows.Count >= 1 Then
                 tcommamnt.Text = IIf(IsDBNull(dt.Rows(0)("commamnt")) = True, 0, dt.Rows(0)("commamnt"))
@@ -546,8 +547,8 @@ skipitem:
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "update ictran" & sYearTag & " set amtbcomm2=(amount-isnull(discamnt,0))+isnull(staxamnt,0) "
-            mQuery = mQuery & "Where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "Where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -556,8 +557,8 @@ skipitem:
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "update ictran" & sYearTag & " set netamnt=(isnull(amtbcomm2,0)-isnull(commamnt2,0)) "
-            mQuery = mQuery & "Where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "Where vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -573,9 +574,9 @@ skipitem:
         mQuery = mQuery & "and a.sinvtranno=ictran" & sYearTag & ".tranno "
         mQuery = mQuery & ") "
         mQuery = mQuery & "where (iscancel is null or iscancel<=0) "
-        mQuery = mQuery & "and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
+        mQuery = mQuery & "and vochtype=@p0 and vochno=@p1 and brancode=" & Val(brancode.Text) & " "
         mQuery = mQuery & "and isnull(sign,0)=0 "
-        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+        mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochtype.Text, vochno.Text)
         If Len(Trim(mErrMessage)) > 0 Then
             MsgBox(mErrMessage)
             Exit Sub

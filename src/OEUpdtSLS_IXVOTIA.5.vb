@@ -271,7 +271,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
             ' counts as not cancelled.
             If vochtype.Text = "SRT" Then
                 mQuery = "select a.* "
-                mQuery &= "from glmast a "
+                mQuery &= "from glmast" & sYearTag & " a "
                 mQuery &= "where (a.iscancel is null or a.iscancel<=0) "
                 mQuery &= "and a.brancode=" & Val(brancode.Text) & " "
                 mQuery &= "and a.vochtype='CSL' and a.vochno='" & SqlText(Trim(squoteno.Text)) & "' "
@@ -284,7 +284,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                 End If
             Else
                 mQuery = "select a.* "
-                mQuery &= "from glmast a "
+                mQuery &= "from glmast" & sYearTag & " a "
                 mQuery &= "where (a.iscancel is null or a.iscancel<=0) "
                 mQuery &= "and a.brancode=" & Val(brancode.Text) & " "
                 mQuery &= "and a.vochtype='SQT' and a.vochno='" & SqlText(Trim(squoteno.Text)) & "' "

@@ -21,9 +21,9 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
         ixy = 0
         mQuery = "select a.*,b.locadesc,c.itemdesc,c.refitemcode,c.pkngunit "
-        mQuery = mQuery & "from ((ictran a "
-        mQuery = mQuery & "left join icloca b on b.brancode=a.brancode and b.locacode=a.locacode) "
-        mQuery = mQuery & "left join icitems c on c.itemcode=a.itemcode) "
+        mQuery = mQuery & "from ((ictran" & sYearTag & " a "
+        mQuery = mQuery & "left join icloca" & sYearTag & " b on b.brancode=a.brancode and b.locacode=a.locacode) "
+        mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=a.itemcode) "
         ' Val turns a non-numeric branch code into 0 rather than raising an error.
         mQuery = mQuery & "where a.brancode=" & Val(brancode.Text) & " "
         ' Single quotes are doubled so that a quote in the text stays inside the SQL string

@@ -55,6 +55,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                         Dim MyChild3 As New ADPickDate
                         With MyChild3
                             .ShowDialog()
+                            .Dispose()
                         End With
 
                         If SelectPickDate = True Then
@@ -755,7 +756,12 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                     DataGridView1.CurrentRow.Cells("commamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("netamnt").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("commpct").Value), 100), 0)
 
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "AMOUNT" Then
-
+                    ' A typed amount is kept, and the discount, tax, net and commission follow it.
+                    DataGridView1.CurrentRow.Cells("discamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("discpct").Value), 100), 0)
+                    DataGridView1.CurrentRow.Cells("staxamnt").Value = Math.Round((Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value)) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("staxpct").Value), 100), 0)
+                    DataGridView1.CurrentRow.Cells("amtbcomm2").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells("staxamnt").Value), 0)
+                    DataGridView1.CurrentRow.Cells("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amtbcomm2").Value) - Val(DataGridView1.CurrentRow.Cells("commamnt2").Value), 0)
+                    DataGridView1.CurrentRow.Cells("commamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("netamnt").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("commpct").Value), 100), 0)
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "DISCPCT" Then
                     ' amount is not recalculated here, so the discount applies to the amount as it
                     ' stands, including a hand-typed one.
@@ -792,8 +798,12 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                     End If
 
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "DISCAMNT" Then
-                    ' A typed discamnt is checked only for branches 1 and 2. A typed discpct is
-                    ' checked for every branch.
+                    ' The tax, net and commission follow the typed discamnt. It is checked only for
+                    ' branches 1 and 2; a typed discpct is checked for every branch.
+                    DataGridView1.CurrentRow.Cells("staxamnt").Value = Math.Round((Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value)) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("staxpct").Value), 100), 0)
+                    DataGridView1.CurrentRow.Cells("amtbcomm2").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells("staxamnt").Value), 0)
+                    DataGridView1.CurrentRow.Cells("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amtbcomm2").Value) - Val(DataGridView1.CurrentRow.Cells("commamnt2").Value), 0)
+                    DataGridView1.CurrentRow.Cells("commamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("netamnt").Value) * Calc_Divide(Val(DataGridView1.CurrentRow.Cells("commpct").Value), 100), 0)
                     If (Val(brancode.Text) = 1 Or Val(brancode.Text) = 2) And Val(DataGridView1.CurrentRow.Cells("discamnt").Value) > 0 And sRetailDiscLimit > 0 Then
                         Dim mtotalamount As Double = Val(DataGridView1.CurrentRow.Cells("amount").Value)
                         Dim mLimitAmount As Double

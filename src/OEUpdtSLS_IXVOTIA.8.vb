@@ -71,11 +71,12 @@ Partial Public Class OEUpdtSLS_IXVOTIA
             If Val(commamnt2.Text) <= 0 Then
                 DataGridView1.Rows(nrow1).Cells("commamnt2").Value = 0
             Else
-                ' Each share is rounded to whole units and capped at what remains, so the shares
-                ' never add up to more than commamnt2. They can add up to less. For example, 10
-                ' spread over three lines of 50 gives 3 each, and 1 is never assigned.
+                ' Each share is rounded to whole units and capped at what remains, and the last
+                ' line takes what is left, so the shares add up to commamnt2. For example, 10
+                ' spread over three lines of 50 gives 3, 3 and 4.
                 lamnt = Math.Round(Val(DataGridView1.Rows(nrow1).Cells("amtbcomm2").Value) * ascomamnt2, 0)
                 If lamnt > scomamnt2 Then lamnt = scomamnt2
+                If nrow1 = DataGridView1.Rows.Count - 1 Then lamnt = scomamnt2
                 scomamnt2 = scomamnt2 - lamnt
                 DataGridView1.Rows(nrow1).Cells("commamnt2").Value = lamnt
             End If

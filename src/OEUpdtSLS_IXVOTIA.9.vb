@@ -412,7 +412,7 @@ Inherits System.Windows.Forms.Form
                 html.Append("</td>")
 
                 Dim mImagefilenameActual As String
-                mImagefilenameActual = dtTable.Rows(j)("itempictcode")
+                mImagefilenameActual = dtTable.Rows(j)("itempictcode") & ""
 
                 ' Spaces, slashes and CR-LF pairs are removed before the name is built, so a code
                 ' of "AB 12/3" becomes items_AB123.jpg under MWeb_URL_Items.
@@ -729,7 +729,7 @@ Inherits System.Windows.Forms.Form
         mChequeNo = ""
         mCardNo = ""
 
-        mQuery = "Select * from OEMast where "
+        mQuery = "Select * from OEMast" & sYearTag & " where "
         ' Returns are settled by CPV documents and all other types by CRV documents. Rows with a
         ' null or non-positive iscancel count as live, so cancelled receipts drop out of both the
         ' printed lines and the balance.

@@ -22,9 +22,11 @@ Public Class EntryTests
             Type(C(f, "cartcode"), "CART01") : Type(C(f, "cartamnt"), "100")
             Answer(Sub() C(f, "h_reference").PerformClick(), Sub(d) CType(d, FindWind).cmdOK.PerformClick())
             Assert.Equal("Walk-in", C(f, "reference").Text)
-            Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick()))
+            InTheAfternoon(Sub() Assert.Empty(Answer(Sub() C(f, "cmdSav").PerformClick())))
             Dim sNo As String = C(f, "vochno").Text
             Assert.Matches("^\d{8}$", sNo)
+            Assert.Matches(" 1[3-9]:", Rows("select entrdttm from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+            If sWindow = "DXB" Then Assert.True(Rows("select doctime from addocstext where docno=@p0", sNo).Rows(0)(0) >= 13 * 3600)
             Assert.Equal(5365.0, Val(C(f, "InvcAmnt").Text))
             Assert.Equal(5365.0, Val(Rows("select InvcAmnt from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0)))
             Assert.Equal(800.0, Rows("select costrate from ictran where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
@@ -107,8 +109,9 @@ Public Class EntryTests
             Assert.Equal({"Payment exist, first remove Payments, Document cannot be cancelled/deleted"}, Answer(Sub() C(f, "cmdDel").PerformClick()))
             Dim sNo As String = SaveNew(f)
             Assert.Equal({"Are You Sure, Cancel this document ?"}, Answer(Sub() C(f, "cmdDel").PerformClick(), No))
-            Assert.Equal({"Are You Sure, Cancel this document ?", "Document Cancelled Seccessfully!"}, Answer(Sub() C(f, "cmdDel").PerformClick(), Yes))
+            InTheAfternoon(Sub() Assert.Equal({"Are You Sure, Cancel this document ?", "Document Cancelled Seccessfully!"}, Answer(Sub() C(f, "cmdDel").PerformClick(), Yes)))
             Assert.Equal(1, Rows("select iscancel from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
+            Assert.Matches(" 1[3-9]:", Rows("select cancdttm from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
             Assert.Equal(1, Rows("select iscancel from ictran where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
             Assert.Equal(0, Rows("select * from gltran where vochtype='SLS' and vochno=@p0", sNo).Rows.Count)
             Assert.Equal("", C(f, "vochno").Text)
@@ -122,6 +125,46 @@ Public Class EntryTests
             Assert.Equal(0, Rows("select iscancel from glmast where vochtype='SLS' and vochno=@p0", sNo).Rows(0)(0))
         Finally
             f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' With a year tag set, the document is saved to, read from, checked and restored in the tagged
+    ''' tables, which hold copies of every table here.
+    ''' </summary>
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub YearTaggedTablesHoldTheDocument(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Dim tables = Rows("show tables").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList()
+        Sql(String.Join("; ", tables.Select(Function(t) "create table " & t & "_y like " & t & "; insert into " & t & "_y select * from " & t)))
+        sYearTag = "_y"
+        Try
+            Sql("insert into glmast_y(brancode,vochtype,vochno,vochdate,iscancel) values(1,'SQT','80000001',curdate(),0)")
+            Dim sNo As String = SaveNew(f)
+            Dim count = Function(sTable As String) CInt(Rows("select count(*) from " & sTable & " where vochtype='SLS' and vochno=@p0 and iscancel=0", sNo).Rows(0)(0))
+            Assert.Equal({1, 4, 0, 0}, {count("ictran_y"), count("gltran_y"), count("ictran"), count("gltran")})
+            Assert.Equal(0, Rows("select count(*) from addocstext where docno=@p0", sNo).Rows(0)(0))
+            C(f, "cmdPrev").PerformClick() : C(f, "cmdNext").PerformClick()
+            Assert.Equal({"C002", "1"}, {C(f, "corrcode").Text, CStr(Lines(C(f, "DataGridView1")).Count)})
+            C(f, "cmdEdt").PerformClick()
+            Assert.Empty(Answer(Sub() Type(C(f, "squoteno"), "80000001"), Sub(d)
+                                                                         C(f, "squoteno").Text = ""
+                                                                         Ok(d)
+                                                                     End Sub))
+            Sql("alter table ictran_y drop column trantype")
+            Assert.Contains("trantype", Answer(Sub() C(f, "cmdSav").PerformClick())(0))
+            Assert.Equal(1, count("ictran_y"))
+            Answer(Sub() C(f, "h_squoteno").PerformClick(), Sub(d)
+                                                                Assert.DoesNotContain("80000001", Lines(C(d, "FindGrid")).Select(Function(r) CStr(r.Cells("DocumentNo").Value)))
+                                                                d.Close()
+                                                            End Sub)
+            Sql("insert into oemast_y(brancode,doctype,docno,refbrancode,refdoctype,refdocno,tcollamnt,drcrsign,iscancel) values(1,'CRV','90000009',1,'SLS',@p0,100,-1,0)", sNo)
+            C(f, "cmdRev").PerformClick()
+            Assert.Equal(100.0, Val(C(f, "tcollamnt").Text))
+        Finally
+            f.Close()
+            sYearTag = ""
+            Sql(String.Join("; ", tables.Select(Function(t) "drop table if exists " & t & "_y")))
         End Try
     End Sub
 

@@ -29,8 +29,12 @@ Public Class PrintTests
             Next
             Assert.DoesNotContain("items_IT001.jpg", sHtml)
             Assert.Contains(MWeb_URL_Items & "items_IT001.jpg", Report(f, "cmdPrntPict"))
+            Sql("insert into ictran select * from ictran where vochtype='SLS' and vochno='00000001' and tranno=1; " _
+                & "update ictran set tranno=9,itemcode='GONE' where vochtype='SLS' and vochno='00000001' and tranno=1 limit 1")
+            Assert.Contains(MWeb_URL_Items & "items_.jpg", Report(f, "cmdPrntPict"))
         Finally
             f.Close()
+            Sql("delete from ictran where itemcode='GONE'")
         End Try
     End Sub
 

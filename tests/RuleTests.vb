@@ -76,6 +76,29 @@ Public Class RuleTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A typed amount takes the discount percent; a typed discount amount is kept; the tax, net and
+    ''' totals follow both.
+    ''' </summary>
+    <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
+    Public Sub TypedAmountAndDiscountCarryThroughTheLine(ByVal sWindow As String)
+        Dim f = Open(sWindow)
+        Try
+            C(f, "cmdNew").PerformClick()
+            Dim g As DataGridView = C(f, "DataGridView1")
+            AddLine(f, "IT001", "2")
+            Dim line = Function() {"discamnt", "staxamnt", "amtbcomm2", "netamnt"}.Select(Function(c) Val(g.Rows(0).Cells(c).Value)).ToArray()
+            Edit(g, 0, "discpct", "5")
+            Assert.Empty(Answer(Sub() Edit(g, 0, "amount", "2000")))
+            Assert.Equal({100.0, 323.0, 2223.0, 2223.0}, line())
+            Assert.Empty(Answer(Sub() Edit(g, 0, "discamnt", "200")))
+            Assert.Equal({200.0, 306.0, 2106.0, 2106.0}, line())
+            Assert.Equal(2106.0, Val(C(f, "tamtbcomm2").Text))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     <Theory, InlineData("IXVOTIA"), InlineData("DXB")>
     Public Sub QuantitySplitsIntoCartonsAndPieces(ByVal sWindow As String)
         Dim f = Open(sWindow)

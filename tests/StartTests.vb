@@ -7,6 +7,7 @@ Public Class StartTests
         Dim f = Open(sWindow)
         Try
             Assert.Equal("SLS", C(f, "vochtype").Text)
+            Sql("update glmast set iscancel=null where vochtype='SLS' and vochno='00000001'")
             C(f, "cmdNext").PerformClick()
             Assert.Equal("00000001", C(f, "vochno").Text)
             Assert.Equal("Ahmed Traders", C(f, "prtyname").Text)
@@ -19,6 +20,7 @@ Public Class StartTests
             Assert.True(C(f, "cmdEdt").Enabled)
         Finally
             f.Close()
+            Sql("update glmast set iscancel=0 where vochtype='SLS' and vochno='00000001'")
         End Try
     End Sub
 

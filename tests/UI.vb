@@ -149,6 +149,21 @@ Module UI
         Return p
     End Function
 
+    ''' <summary>
+    ''' Runs act with the local clock moved to 13 o'clock of the same day.
+    ''' </summary>
+    Sub InTheAfternoon(ByVal act As Action)
+        Dim o As Integer = 13 - Date.UtcNow.Hour
+        Environment.SetEnvironmentVariable("TZ", "Etc/GMT" & If(o > 0, "-", "+") & Math.Abs(o))
+        TimeZoneInfo.ClearCachedData()
+        Try
+            act()
+        Finally
+            Environment.SetEnvironmentVariable("TZ", Nothing)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+    End Sub
+
     Function Rows(ByVal sSql As String, ByVal ParamArray args() As Object) As DataTable
         Return getdata(dsnCompType, dsnCompStr, sSql, args)
     End Function
