@@ -63,7 +63,7 @@ Public Class FindCSL
         With FindGrid.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
             .ForeColor = Color.White
-            .Font = New Font(FindGrid.Font, FontStyle.Bold)
+            If Not .Font.Bold Then .Font = New Font(FindGrid.Font, FontStyle.Bold)
             .Alignment = DataGridViewContentAlignment.MiddleCenter
         End With
 

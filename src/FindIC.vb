@@ -69,7 +69,7 @@ Public Class FindIC
         With FindGrid.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
             .ForeColor = Color.White
-            .Font = New Font(FindGrid.Font, FontStyle.Bold)
+            If Not .Font.Bold Then .Font = New Font(FindGrid.Font, FontStyle.Bold)
             .Alignment = DataGridViewContentAlignment.MiddleCenter
         End With
         With FindGrid

@@ -64,7 +64,7 @@ Public Class FindSRT
         With FindGrid
             .ColumnHeadersDefaultCellStyle.BackColor = Color.Navy
             .ColumnHeadersDefaultCellStyle.ForeColor = Color.White
-            .ColumnHeadersDefaultCellStyle.Font = New Font(FindGrid.Font, FontStyle.Bold)
+            If Not .ColumnHeadersDefaultCellStyle.Font.Bold Then .ColumnHeadersDefaultCellStyle.Font = New Font(FindGrid.Font, FontStyle.Bold)
             .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             .ReadOnly = True
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCellsExceptHeaders

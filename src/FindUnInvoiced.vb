@@ -60,7 +60,7 @@ Public Class FindUnInvoiced
         With FindGrid.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
             .ForeColor = Color.White
-            .Font = New Font(FindGrid.Font, FontStyle.Bold)
+            If Not .Font.Bold Then .Font = New Font(FindGrid.Font, FontStyle.Bold)
             .Alignment = DataGridViewContentAlignment.MiddleCenter
         End With
         With FindGrid

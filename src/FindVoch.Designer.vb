@@ -192,6 +192,7 @@ Partial Class FindVoch
         Me.Controls.Add(Me.Panel1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
+        Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.Name = "FindVoch"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen

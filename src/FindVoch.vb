@@ -89,7 +89,7 @@ Public Class FindVoch
         With DataGridView1.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
             .ForeColor = Color.White
-            .Font = New Font(DataGridView1.Font, FontStyle.Bold)
+            If Not .Font.Bold Then .Font = New Font(DataGridView1.Font, FontStyle.Bold)
             .Alignment = DataGridViewContentAlignment.MiddleCenter
         End With
         With Me.DataGridView1
@@ -121,6 +121,8 @@ Public Class FindVoch
 
     End Sub
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+        ' A double-click on a column header (row index -1) only sizes or sorts the column.
+        If e.RowIndex < 0 Then Exit Sub
         If Me.DataGridView1.Rows.Count > 0 Then
             If e.RowIndex >= 0 Then
                 With Me.DataGridView1
@@ -148,8 +150,7 @@ Public Class FindVoch
                 End With
             End If
         End If
-        ' A double-click always accepts and closes. On a header row, where RowIndex is -1,
-        ' TextBox2 keeps its earlier value.
+        ' A double-click on a row always accepts and closes.
         sHelpSele = True
         sHelpText = Me.TextBox2.Text
         Me.Close()
@@ -213,8 +214,8 @@ Public Class FindVoch
                             & " (a.vochno like '%" & QuoteSearchText(Me.TextBox1.Text) & "%')) "
             End If
             ' This query is rebuilt from sHelpQuery, so the prefix added in Find_Now is not in it,
-            ' and it adds sHelpQuery2 with no "desc".
-            sHelpRSet = sHelpQuery & "where " & sHelpCond1 & " " & sHelpCond2 & " " & sHelpQuery2 & " order by " & sHelpOrder
+            ' and it adds sHelpQuery2, in Find_Now's order.
+            sHelpRSet = sHelpQuery & "where " & sHelpCond1 & " " & sHelpCond2 & " " & sHelpQuery2 & " order by " & sHelpOrder & " desc "
             dtHelpData = New DataTable("HelpData")
             dtHelpData = getdata(dsnCompType, dsnCompStr, sHelpRSet)
 

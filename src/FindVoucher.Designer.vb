@@ -176,6 +176,7 @@ Partial Class FindVoucher
         Me.Controls.Add(Me.Panel1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
+        Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.Name = "FindVoucher"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen

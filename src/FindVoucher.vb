@@ -94,7 +94,7 @@ Public Class FindVoucher
         With DataGridView1.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
             .ForeColor = Color.White
-            .Font = New Font(DataGridView1.Font, FontStyle.Bold)
+            If Not .Font.Bold Then .Font = New Font(DataGridView1.Font, FontStyle.Bold)
             .Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         End With
         With DataGridView1
@@ -127,6 +127,8 @@ Public Class FindVoucher
         End With
     End Sub
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+        ' A double-click on a column header (row index -1) only sizes or sorts the column.
+        If e.RowIndex < 0 Then Exit Sub
         If DataGridView1.Rows.Count > 0 Then
             If e.RowIndex >= 0 Then
                 With DataGridView1
@@ -157,8 +159,7 @@ Public Class FindVoucher
                 End With
             End If
         End If
-        ' A double-click on the header row also closes the form and returns whatever TextBox2
-        ' holds.
+        ' A double-click on a row always accepts and closes.
         sHelpSele = True
         sHelpText = TextBox2.Text
         Me.Close()

@@ -72,7 +72,7 @@ Public Class FindWind
         With DataGridView1.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
             .ForeColor = Color.White
-            .Font = New Font(DataGridView1.Font, FontStyle.Bold)
+            If Not .Font.Bold Then .Font = New Font(DataGridView1.Font, FontStyle.Bold)
             .Alignment = DataGridViewContentAlignment.MiddleCenter
         End With
 
@@ -94,6 +94,8 @@ Public Class FindWind
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+        ' A double-click on a column header (row index -1) only sizes or sorts the column.
+        If e.RowIndex < 0 Then Exit Sub
         If DataGridView1.Rows.Count > 0 Then
             If e.RowIndex >= 0 Then
                 With DataGridView1
@@ -119,8 +121,7 @@ Public Class FindWind
                 End With
             End If
         End If
-        ' This runs even for a header double-click (row index -1), returning whatever TextBox2
-        ' already holds.
+        ' A double-click on a row always accepts and closes.
         sHelpSele = True
         sHelpText = TextBox2.Text
         Me.Close()

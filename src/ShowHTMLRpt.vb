@@ -127,6 +127,7 @@ Public Class ShowHTMLRpt
         saveDoc.FileName = "PDFDocument.PDF"
 
         If saveDoc.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            Dim fs As FileStream = Nothing
             Try
                 Cursor = System.Windows.Forms.Cursors.WaitCursor
                 Dim builder = New StringBuilder()
@@ -135,7 +136,7 @@ Public Class ShowHTMLRpt
                 Dim pdfFile As String = saveDoc.FileName()
 
                 Dim sw As New StringWriter()
-                Dim fs As New FileStream(pdfFile, FileMode.Create)
+                fs = New FileStream(pdfFile, FileMode.Create)
 
                 ' A4 page with margins left 10, right 10, top 100 and bottom 0 points.
                 Dim pdfDoc As New Document(PageSize.A4, 10.0F, 10.0F, 100.0F, 0.0F)
@@ -157,6 +158,7 @@ Public Class ShowHTMLRpt
             Catch ex As Exception
                 ' Reset here too so the wait cursor does not stay up behind the error box.
                 Cursor = System.Windows.Forms.Cursors.Default
+                If fs IsNot Nothing Then fs.Close()
                 MsgBox(ex.ToString)
             End Try
         End If
