@@ -121,8 +121,6 @@ Public Class FindVoch
 
     End Sub
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
-        ' A double-click on a column header (row index -1) only sizes or sorts the column.
-        If e.RowIndex < 0 Then Exit Sub
         If Me.DataGridView1.Rows.Count > 0 Then
             If e.RowIndex >= 0 Then
                 With Me.DataGridView1
@@ -148,12 +146,13 @@ Public Class FindVoch
                         Me.TextBox1.Text = (.Rows(e.RowIndex).Cells(1).Value)
                     End If
                 End With
+                ' Only a double-click on a row accepts and closes; one on a column header (row
+                ' index -1) only sizes or sorts the column.
+                sHelpSele = True
+                sHelpText = Me.TextBox2.Text
+                Me.Close()
             End If
         End If
-        ' A double-click on a row always accepts and closes.
-        sHelpSele = True
-        sHelpText = Me.TextBox2.Text
-        Me.Close()
     End Sub
 
     Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown

@@ -127,8 +127,6 @@ Public Class FindVoucher
         End With
     End Sub
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
-        ' A double-click on a column header (row index -1) only sizes or sorts the column.
-        If e.RowIndex < 0 Then Exit Sub
         If DataGridView1.Rows.Count > 0 Then
             If e.RowIndex >= 0 Then
                 With DataGridView1
@@ -157,12 +155,13 @@ Public Class FindVoucher
                     End If
                     AddHandler TextBox1.TextChanged, AddressOf TextBox1_TextChanged
                 End With
+                ' Only a double-click on a row accepts and closes; one on a column header (row
+                ' index -1) only sizes or sorts the column.
+                sHelpSele = True
+                sHelpText = TextBox2.Text
+                Me.Close()
             End If
         End If
-        ' A double-click on a row always accepts and closes.
-        sHelpSele = True
-        sHelpText = TextBox2.Text
-        Me.Close()
     End Sub
 
     Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown

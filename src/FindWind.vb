@@ -94,8 +94,6 @@ Public Class FindWind
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
-        ' A double-click on a column header (row index -1) only sizes or sorts the column.
-        If e.RowIndex < 0 Then Exit Sub
         If DataGridView1.Rows.Count > 0 Then
             If e.RowIndex >= 0 Then
                 With DataGridView1
@@ -119,12 +117,13 @@ Public Class FindWind
                         TextBox1.Text = .Rows(e.RowIndex).Cells(1).Value 'txt1.text is for search text
                     End If
                 End With
+                ' Only a double-click on a row accepts and closes; one on a column header (row
+                ' index -1) only sizes or sorts the column.
+                sHelpSele = True
+                sHelpText = TextBox2.Text
+                Me.Close()
             End If
         End If
-        ' A double-click on a row always accepts and closes.
-        sHelpSele = True
-        sHelpText = TextBox2.Text
-        Me.Close()
 
     End Sub
 
