@@ -225,11 +225,11 @@ Partial Public Class OEUpdtSLS_DXB
     End Sub
 
 
-    Private Sub cmdPrvw_Click(sender As Object, e As EventArgs) Handles cmdPrnt.Click
+    Private Sub cmdPrnt_Click(sender As Object, e As EventArgs) Handles cmdPrnt.Click
         RefrPrnt(3)
     End Sub
 
-    Private Sub cmdInvcsPict_Click(sender As Object, e As EventArgs) Handles cmdPrntPict.Click
+    Private Sub cmdPrntPict_Click(sender As Object, e As EventArgs) Handles cmdPrntPict.Click
         RefrPrnt(2)
     End Sub
 

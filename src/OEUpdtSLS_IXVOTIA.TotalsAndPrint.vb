@@ -305,11 +305,11 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
     End Sub
 
-    Private Sub cmdPrvw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrnt.Click
+    Private Sub cmdPrnt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrnt.Click
         Call RefrPrnt(3)
     End Sub
 
-    Private Sub cmdInvcsPict_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrntPict.Click
+    Private Sub cmdPrntPict_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrntPict.Click
         Call RefrPrnt(2)
 
     End Sub

@@ -91,8 +91,8 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     Friend WithEvents cmdPrnt As System.Windows.Forms.ToolStripButton
     Friend WithEvents cmdExt As System.Windows.Forms.ToolStripButton
     Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
-    Friend WithEvents GeneralLedgerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CompanyProfileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportToExcelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ExitToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -306,7 +306,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     ''' <summary>
     ''' Saves the invoice's report as a .xls file, through the report window's XLS export.
     ''' </summary>
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         RefrPrnt(0)
         If dtTable.Rows.Count <= 0 Then Exit Sub
         Using objHTML As New ShowHTMLRpt

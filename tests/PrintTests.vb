@@ -172,7 +172,7 @@ Public Class PrintTests
         Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "x" & Now.Ticks & ".xls")
         Try
             C(f, "cmdNext").PerformClick()
-            Dim msgs = Answer(Sub() C(f, "CompanyProfileToolStripMenuItem").PerformClick(), SaveAs(sFile))
+            Dim msgs = Answer(Sub() C(f, "ExportToExcelToolStripMenuItem").PerformClick(), SaveAs(sFile))
             Assert.Equal(sFile & " created successfully!", msgs(1))
             Assert.Contains("Ahmed Traders", IO.File.ReadAllText(sFile))
             Assert.Contains("25,935.00", IO.File.ReadAllText(sFile))
