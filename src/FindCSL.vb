@@ -58,7 +58,7 @@ Public Class FindCSL
     ''' Builds the query from the filter boxes each time, runs it and rebinds the grid.
     ''' </summary>
     Private Sub Find_Now()
-        Dim sorteddate As Date
+        Dim sStartDate As Date
 
         With FindGrid.ColumnHeadersDefaultCellStyle
             .BackColor = Color.Navy
@@ -94,9 +94,9 @@ Public Class FindCSL
         ' is compared as text against style 112 (yyyymmdd), so both sides must use that form.
         If sUserType <> "A" And sUserType <> "S" Then
             If sReportLimitDays <> 0 Then
-                sorteddate = Now()
-                sorteddate = sorteddate.AddDays(sReportLimitDays * -1)
-                mFindQuery = mFindQuery & "and convert(varchar(8),a.vochdate,112)>='" & Format(sorteddate, sdtqueryiso) & "' "
+                sStartDate = Now()
+                sStartDate = sStartDate.AddDays(sReportLimitDays * -1)
+                mFindQuery = mFindQuery & "and convert(varchar(8),a.vochdate,112)>='" & Format(sStartDate, sdtqueryiso) & "' "
             End If
         End If
 

@@ -21,7 +21,7 @@ Public Class FindVoch
     End Sub
 
     Private Sub Find_Now()
-        Dim date6 As Date
+        Dim sStartDate As Date
 
         sHelpQuery = "select a.vochdate as VoucherDate,a.vochno as VoucherNo,a.acctcode as AcctCode,a.acctdesc as Description," _
         & "a.dramount as Debit," _
@@ -34,12 +34,12 @@ Public Class FindVoch
         ' The day limit skips user types "A" and "S", and a limit of 0 means no limit.
         If (sUserType <> "A") And (sUserType <> "S") Then
             If sReportLimitDays <> 0 Then
-                date6 = Now
-                date6 = date6.AddDays(-sReportLimitDays)
+                sStartDate = Now
+                sStartDate = sStartDate.AddDays(-sReportLimitDays)
                 ' Style 112 gives yyyymmdd, and the two sides compare as text, so sdtqueryiso must
                 ' produce the same 8-character form. With a limit of 30, rows dated before 30 days
                 ' ago are dropped.
-                sHelpCond1 = sHelpCond1 & "and convert(varchar(8),a.vochdate,112)>='" & Format(date6, sdtqueryiso) & "' "
+                sHelpCond1 = sHelpCond1 & "and convert(varchar(8),a.vochdate,112)>='" & Format(sStartDate, sdtqueryiso) & "' "
             End If
         End If
         ' The typed search text filters this search too, as it does while typing.

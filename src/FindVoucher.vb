@@ -37,12 +37,11 @@ Public Class FindVoucher
         ' Users of type A or S see every date, and a limit of 0 means no limit for anyone.
         If sUserType <> "A" And sUserType <> "S" Then
             If sReportLimitDays <> 0 Then
-                Dim tmpdt1 As DateTime = Now
-                Dim tmpdt2 As DateTime = tmpdt1.AddDays(-sReportLimitDays)
+                Dim sStartDate As DateTime = Now.AddDays(-sReportLimitDays)
                 ' Style 112 turns the date into yyyymmdd text, so the comparison is between
                 ' strings and sdtqueryiso must give the same form. For example, with a limit of 30
                 ' days, only entries from today minus 30 days onward are shown.
-                sHelpCond1 = sHelpCond1 + "and convert(varchar(8),a.vochdate,112)>='" + Format(tmpdt2, sdtqueryiso) + "' "
+                sHelpCond1 = sHelpCond1 + "and convert(varchar(8),a.vochdate,112)>='" + Format(sStartDate, sdtqueryiso) + "' "
             End If
         End If
         sHelpCond2 = ""

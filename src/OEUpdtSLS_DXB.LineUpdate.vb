@@ -37,7 +37,7 @@ Partial Public Class OEUpdtSLS_DXB
         ' Lookups, validation and recalculation happen only when AddMode is 1 or more, the grid is
         ' editable and it has rows. Otherwise only the locks above apply.
         If AddMode >= 1 And DataGridView1.ReadOnly = False And DataGridView1.RowCount > 0 Then
-            Dim ADPickDate_Renamed As ADPickDate
+            Dim frmPickDate As ADPickDate
             txtMessage.Text = " "
             ' After the lookup fills the cell, control still falls through to the column checks
             ' below, so the chosen value is validated and the row recalculated in the same call.
@@ -50,8 +50,8 @@ Partial Public Class OEUpdtSLS_DXB
                         ' closes. Clearing it first stops an earlier pick from being applied
                         ' again.
                         SelectPickDate = False
-                        ADPickDate_Renamed = New ADPickDate
-                        With ADPickDate_Renamed
+                        frmPickDate = New ADPickDate
+                        With frmPickDate
                             .ShowDialog()
                             .Dispose()
                         End With

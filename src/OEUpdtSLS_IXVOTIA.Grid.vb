@@ -9,8 +9,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     ''' </summary>
     Sub PopulateDataGridView()
         Dim DtTemp As DataTable
-        Dim ixx As Integer, ixy As Integer
-        Dim DgRow As String()
+        Dim i As Integer
         Dim ArrRow() As String
         DataGridView1.Rows.Clear()
         SetupGridView1()
@@ -19,7 +18,6 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         ' lock state they already had.
         If Len(Trim(vochno.Text)) = 0 Then Exit Sub
 
-        ixy = 0
         mQuery = "select a.*,b.locadesc,c.itemdesc,c.refitemcode,c.pkngunit "
         mQuery = mQuery & "from ((ictran" & sYearTag & " a "
         mQuery = mQuery & "left join icloca" & sYearTag & " b on b.brancode=a.brancode and b.locacode=a.locacode) "
@@ -32,55 +30,54 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         mQuery = mQuery & "and a.vochno='" & Replace(Trim(vochno.Text), "'", "''") & "' "
         mQuery = mQuery & "order by a.brancode,a.vochtype,a.vochno,a.tranno "
         DtTemp = getdata(dsnCompType, dsnCompStr, mQuery)
-        For ixx = 0 To DtTemp.Rows.Count - 1
+        For i = 0 To DtTemp.Rows.Count - 1
             ' Rows with no item code are skipped. The serial number still follows the query row
             ' position, so a skipped row leaves a gap in numbering.
-            If Not IsDBNull(DtTemp.Rows(ixx).Item("itemcode")) Then
+            If Not IsDBNull(DtTemp.Rows(i).Item("itemcode")) Then
                 ReDim Preserve ArrRow(0 To 25)
-                ArrRow(0) = ixx + 1
+                ArrRow(0) = i + 1
                 ' A null text field becomes a single space, and a null numeric field becomes 0.
-                ArrRow(1) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("locacode")), " ", DtTemp.Rows(ixx).Item("locacode"))
+                ArrRow(1) = IIf(IsDBNull(DtTemp.Rows(i).Item("locacode")), " ", DtTemp.Rows(i).Item("locacode"))
                 ArrRow(2) = ""
-                ArrRow(3) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("itemcode")), " ", DtTemp.Rows(ixx).Item("itemcode"))
+                ArrRow(3) = IIf(IsDBNull(DtTemp.Rows(i).Item("itemcode")), " ", DtTemp.Rows(i).Item("itemcode"))
                 ArrRow(4) = ""
-                ArrRow(5) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("refitemcode")), " ", DtTemp.Rows(ixx).Item("refitemcode"))
+                ArrRow(5) = IIf(IsDBNull(DtTemp.Rows(i).Item("refitemcode")), " ", DtTemp.Rows(i).Item("refitemcode"))
                 ArrRow(6) = ""
-                ArrRow(7) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("itemdesc")), " ", DtTemp.Rows(ixx).Item("itemdesc"))
-                ArrRow(8) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("pkngunit")), " ", DtTemp.Rows(ixx).Item("pkngunit"))
+                ArrRow(7) = IIf(IsDBNull(DtTemp.Rows(i).Item("itemdesc")), " ", DtTemp.Rows(i).Item("itemdesc"))
+                ArrRow(8) = IIf(IsDBNull(DtTemp.Rows(i).Item("pkngunit")), " ", DtTemp.Rows(i).Item("pkngunit"))
                 ArrRow(9) = ""
-                ArrRow(10) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("qty")), 0, DtTemp.Rows(ixx).Item("qty"))
-                ArrRow(11) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("qtyc")), 0, DtTemp.Rows(ixx).Item("qtyc"))
-                ArrRow(12) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("qtyp")), 0, DtTemp.Rows(ixx).Item("qtyp"))
-                ArrRow(13) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("rate")), 0, DtTemp.Rows(ixx).Item("rate"))
-                ArrRow(14) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("amount")), 0, DtTemp.Rows(ixx).Item("amount"))
-                ArrRow(15) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("discpct")), 0, DtTemp.Rows(ixx).Item("discpct"))
-                ArrRow(16) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("discamnt")), 0, DtTemp.Rows(ixx).Item("discamnt"))
-                ArrRow(17) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("staxpct")), 0, DtTemp.Rows(ixx).Item("staxpct"))
-                ArrRow(18) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("staxamnt")), 0, DtTemp.Rows(ixx).Item("staxamnt"))
-                ArrRow(19) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("amtbcomm2")), 0, DtTemp.Rows(ixx).Item("amtbcomm2"))
-                ArrRow(20) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("commamnt2")), 0, DtTemp.Rows(ixx).Item("commamnt2"))
-                ArrRow(21) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("netamnt")), 0, DtTemp.Rows(ixx).Item("netamnt"))
-                ArrRow(22) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("commpct")), 0, DtTemp.Rows(ixx).Item("commpct"))
-                ArrRow(23) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("commamnt")), 0, DtTemp.Rows(ixx).Item("commamnt"))
-                ArrRow(24) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("qtyret")), 0, DtTemp.Rows(ixx).Item("qtyret"))
-                ArrRow(25) = IIf(IsDBNull(DtTemp.Rows(ixx).Item("qtydsp")), 0, DtTemp.Rows(ixx).Item("qtydsp"))
+                ArrRow(10) = IIf(IsDBNull(DtTemp.Rows(i).Item("qty")), 0, DtTemp.Rows(i).Item("qty"))
+                ArrRow(11) = IIf(IsDBNull(DtTemp.Rows(i).Item("qtyc")), 0, DtTemp.Rows(i).Item("qtyc"))
+                ArrRow(12) = IIf(IsDBNull(DtTemp.Rows(i).Item("qtyp")), 0, DtTemp.Rows(i).Item("qtyp"))
+                ArrRow(13) = IIf(IsDBNull(DtTemp.Rows(i).Item("rate")), 0, DtTemp.Rows(i).Item("rate"))
+                ArrRow(14) = IIf(IsDBNull(DtTemp.Rows(i).Item("amount")), 0, DtTemp.Rows(i).Item("amount"))
+                ArrRow(15) = IIf(IsDBNull(DtTemp.Rows(i).Item("discpct")), 0, DtTemp.Rows(i).Item("discpct"))
+                ArrRow(16) = IIf(IsDBNull(DtTemp.Rows(i).Item("discamnt")), 0, DtTemp.Rows(i).Item("discamnt"))
+                ArrRow(17) = IIf(IsDBNull(DtTemp.Rows(i).Item("staxpct")), 0, DtTemp.Rows(i).Item("staxpct"))
+                ArrRow(18) = IIf(IsDBNull(DtTemp.Rows(i).Item("staxamnt")), 0, DtTemp.Rows(i).Item("staxamnt"))
+                ArrRow(19) = IIf(IsDBNull(DtTemp.Rows(i).Item("amtbcomm2")), 0, DtTemp.Rows(i).Item("amtbcomm2"))
+                ArrRow(20) = IIf(IsDBNull(DtTemp.Rows(i).Item("commamnt2")), 0, DtTemp.Rows(i).Item("commamnt2"))
+                ArrRow(21) = IIf(IsDBNull(DtTemp.Rows(i).Item("netamnt")), 0, DtTemp.Rows(i).Item("netamnt"))
+                ArrRow(22) = IIf(IsDBNull(DtTemp.Rows(i).Item("commpct")), 0, DtTemp.Rows(i).Item("commpct"))
+                ArrRow(23) = IIf(IsDBNull(DtTemp.Rows(i).Item("commamnt")), 0, DtTemp.Rows(i).Item("commamnt"))
+                ArrRow(24) = IIf(IsDBNull(DtTemp.Rows(i).Item("qtyret")), 0, DtTemp.Rows(i).Item("qtyret"))
+                ArrRow(25) = IIf(IsDBNull(DtTemp.Rows(i).Item("qtydsp")), 0, DtTemp.Rows(i).Item("qtydsp"))
 
-                DgRow = ArrRow
-                DataGridView1.Rows.Add(DgRow)
+                DataGridView1.Rows.Add(ArrRow)
             End If
-        Next ixx
+        Next i
 
         ' A row whose recalculation raises an error keeps its loaded values, and the loop moves on
         ' to the next row.
         On Error Resume Next
-        For ixx = 0 To DataGridView1.Rows.Count - 1
+        For i = 0 To DataGridView1.Rows.Count - 1
             ' The amount before commission is recalculated, which replaces the stored value. For
             ' example, 1000 - 50 discount + 85 tax = 1035.
-            DataGridView1.Rows(ixx).Cells("amtbcomm2").Value = Val(DataGridView1.Rows(ixx).Cells("amount").Value) - Val(DataGridView1.Rows(ixx).Cells("discamnt").Value) + Val(DataGridView1.Rows(ixx).Cells("staxamnt").Value)
+            DataGridView1.Rows(i).Cells("amtbcomm2").Value = Val(DataGridView1.Rows(i).Cells("amount").Value) - Val(DataGridView1.Rows(i).Cells("discamnt").Value) + Val(DataGridView1.Rows(i).Cells("staxamnt").Value)
             ' This must run after the line above because it reads the new value. For example, 1035
             ' - 20 commission = 1015 net.
-            DataGridView1.Rows(ixx).Cells("netamnt").Value = Val(DataGridView1.Rows(ixx).Cells("amtbcomm2").Value) - Val(DataGridView1.Rows(ixx).Cells("commamnt2").Value)
-        Next ixx
+            DataGridView1.Rows(i).Cells("netamnt").Value = Val(DataGridView1.Rows(i).Cells("amtbcomm2").Value) - Val(DataGridView1.Rows(i).Cells("commamnt2").Value)
+        Next i
         On Error GoTo 0
 
         ' Both branches set ReadOnly and the colour, so each reload shows the current permission.

@@ -52,8 +52,8 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                         ' Reset before the dialog so that a date from an earlier pick is not
                         ' written when the dialog closes without a choice.
                         SelectPickDate = False
-                        Dim MyChild3 As New ADPickDate
-                        With MyChild3
+                        Dim frmPickDate As New ADPickDate
+                        With frmPickDate
                             .ShowDialog()
                             .Dispose()
                         End With
@@ -90,9 +90,9 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                             & "where (iscancel is null or iscancel<=0) and brancode=" & Val(brancode.Text) & " " _
                             & "and (inactive is null or inactive<=0) " _
                             & "and locacode=" & Val(DataGridView1.CurrentRow.Cells("locacode").Value) & " "
-                    Dim dtHDeliveredBy1 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                    Dim dtLoca As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
-                    If dtHDeliveredBy1.Rows.Count <= 0 Then
+                    If dtLoca.Rows.Count <= 0 Then
                         ' A blank code gives no message even when nothing matches, so a line may
                         ' be left without a location.
                         If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 Then
@@ -101,7 +101,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dtHDeliveredBy1.Rows(0)("locacode")) = True Then
+                        If IsDBNull(dtLoca.Rows(0)("locacode")) = True Then
                             ' A matching row with a null locacode counts as invalid, except on the
                             ' grid's last row.
                             If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
@@ -118,16 +118,16 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                     mQuery = "Select * from icloca" & sYearTag & " " _
                             & "where (iscancel is null or iscancel<=0) and brancode=" & Val(brancode.Text) & " " _
                             & "and locacode=" & Val(DataGridView1.CurrentRow.Cells("locacode").Value) & " "
-                    Dim dtHDeliveredBy As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                    Dim dtLoca As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                     mErrMessage = " "
-                    If dtHDeliveredBy.Rows.Count <= 0 Then
+                    If dtLoca.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 Then
                             mErrMessage = "Invalid Code, please enter a valid one!"
                             DataGridView1.CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dtHDeliveredBy.Rows(0)("locacode")) = True Then
+                        If IsDBNull(dtLoca.Rows(0)("locacode")) = True Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 mErrMessage = "Invalid Code, please enter a valid one!"
                                 DataGridView1.CurrentCell.Selected = True
@@ -155,13 +155,13 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 & "where (a.iscancel is null or a.iscancel<=0) " _
                                 & "and (a.inactive is null or a.inactive<=0) " _
                                 & "and a.itemcode='" & Replace(DataGridView1.CurrentRow.Cells("itemcode").Value & "", "'", "''") & "' "
-                        Dim dtHDeliveredBy2 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                        Dim dtItem As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                         txtMessage.Text = " "
                         ' itemdesc is blanked before the lookup, so a failed lookup leaves no
                         ' description from the previous item.
                         DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
 
-                        If dtHDeliveredBy2.Rows.Count <= 0 Then
+                        If dtItem.Rows.Count <= 0 Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 DataGridView1.CurrentCell.Selected = True
@@ -170,7 +170,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                         Else
                             ' A matching row whose itemcode is null counts as invalid, but no
                             ' message is given on the grid's last row.
-                            If IsDBNull(dtHDeliveredBy2.Rows(0)("itemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0)("itemcode")) = True Then
                                 If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                     txtMessage.Text = "Invalid Code, please enter a valid one!"
                                     DataGridView1.CurrentCell.Selected = True
@@ -180,66 +180,66 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 ' refitemcode is cleared first, so a null in the item row leaves
                                 ' it empty rather than keeping the old code.
                                 DataGridView1.CurrentRow.Cells("refitemcode").Value = ""
-                                If IsDBNull(dtHDeliveredBy2.Rows(0)("refitemcode")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("refitemcode")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dtHDeliveredBy2.Rows(0)("refitemcode"))
+                                    DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dtItem.Rows(0)("refitemcode"))
                                 End If
 
 
                                 DataGridView1.CurrentRow.Cells("itemdesc").Value = ""
-                                If IsDBNull(dtHDeliveredBy2.Rows(0)("itemdesc")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("itemdesc")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtHDeliveredBy2.Rows(0)("itemdesc"))
+                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtItem.Rows(0)("itemdesc"))
                                 End If
 
                                 ' A null pkngunit, packsize or wtpunit keeps the previous value,
                                 ' both in the row and in the form fields, so values from an
                                 ' earlier item can remain.
-                                If IsDBNull(dtHDeliveredBy2.Rows(0)("pkngunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("pkngunit")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtHDeliveredBy2.Rows(0)("pkngunit"))
-                                    pkngunit.Text = Trim(dtHDeliveredBy2.Rows(0)("pkngunit"))
+                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0)("pkngunit"))
+                                    pkngunit.Text = Trim(dtItem.Rows(0)("pkngunit"))
                                 End If
 
                                 ' packsize and wtpunit are kept on the form for the qty, qtyc and
                                 ' qtyp conversions further down.
-                                If IsDBNull(dtHDeliveredBy2.Rows(0)("packsize")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("packsize")) = True Then
                                 Else
-                                    packsize.Text = Val(dtHDeliveredBy2.Rows(0)("packsize"))
+                                    packsize.Text = Val(dtItem.Rows(0)("packsize"))
                                 End If
-                                If IsDBNull(dtHDeliveredBy2.Rows(0)("wtpunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("wtpunit")) = True Then
                                 Else
-                                    wtpunit.Text = Val(dtHDeliveredBy2.Rows(0)("wtpunit"))
+                                    wtpunit.Text = Val(dtItem.Rows(0)("wtpunit"))
                                 End If
 
                                 Dim dblstax As Double = 0
-                                Dim dblcost As Double = 0
+                                Dim dblprice As Double = 0
                                 ' icitemrate takes no year suffix and is filtered by branch. If no
                                 ' rate row exists, rate and staxpct are written as 0, replacing
                                 ' what the row held.
                                 mQuery = "select * from icitemrate a " _
                                         & "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " " _
                                         & "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value), "'", "''") & "' "
-                                Dim dtHDeliveredBy8 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                                Dim dtRate As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
 
-                                If dtHDeliveredBy8.Rows.Count <= 0 Then
+                                If dtRate.Rows.Count <= 0 Then
                                 Else
-                                    If IsDBNull(dtHDeliveredBy8.Rows(0)("whprice")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("whprice")) = True Then
                                     Else
                                         ' whprice is the rate filled into the line. The user can
                                         ' change it only when SEditSaleRate allows.
-                                        dblcost = Val(dtHDeliveredBy8.Rows(0)("whprice"))
+                                        dblprice = Val(dtRate.Rows(0)("whprice"))
                                     End If
 
-                                    If IsDBNull(dtHDeliveredBy8.Rows(0)("staxpct")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("staxpct")) = True Then
                                     Else
-                                        dblstax = Val(dtHDeliveredBy8.Rows(0)("staxpct"))
+                                        dblstax = Val(dtRate.Rows(0)("staxpct"))
                                     End If
                                 End If
                                 DataGridView1.CurrentRow.Cells("staxpct").Value = dblstax
                                 ' Writing rate here is what makes the amount recalculation below
                                 ' price the new item.
-                                DataGridView1.CurrentRow.Cells("rate").Value = dblcost
+                                DataGridView1.CurrentRow.Cells("rate").Value = dblprice
 
                             End If
                         End If
@@ -279,17 +279,17 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                     If MIsEdit = True Then
                         ' The GetItems result is read here field by field in the same way as the
                         ' query result in the ITEMCODE branch.
-                        Dim dtHDeliveredBy3 As DataTable = GetItems(DataGridView1.CurrentRow.Cells("itemcode").Value)
+                        Dim dtItem As DataTable = GetItems(DataGridView1.CurrentRow.Cells("itemcode").Value)
                         mErrMessage = " "
 
-                        If dtHDeliveredBy3.Rows.Count <= 0 Then
+                        If dtItem.Rows.Count <= 0 Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 Then
                                 mErrMessage = "Invalid Code, please enter a valid one!"
                                 DataGridView1.CurrentCell.Selected = True
                                 Beep()
                             End If
                         Else
-                            If IsDBNull(dtHDeliveredBy3.Rows(0)("itemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0)("itemcode")) = True Then
                                 If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                     mErrMessage = "Invalid Code, please enter a valid one!"
                                     DataGridView1.CurrentCell.Selected = True
@@ -297,53 +297,53 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 End If
                             Else
                                 DataGridView1.CurrentRow.Cells("refitemcode").Value = ""
-                                If IsDBNull(dtHDeliveredBy3.Rows(0)("refitemcode")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("refitemcode")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dtHDeliveredBy3.Rows(0)("refitemcode"))
+                                    DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dtItem.Rows(0)("refitemcode"))
                                 End If
 
 
                                 DataGridView1.CurrentRow.Cells("itemdesc").Value = ""
-                                If IsDBNull(dtHDeliveredBy3.Rows(0)("itemdesc")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("itemdesc")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtHDeliveredBy3.Rows(0)("itemdesc"))
+                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtItem.Rows(0)("itemdesc"))
                                 End If
 
-                                If IsDBNull(dtHDeliveredBy3.Rows(0)("pkngunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("pkngunit")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtHDeliveredBy3.Rows(0)("pkngunit"))
-                                    pkngunit.Text = Trim(dtHDeliveredBy3.Rows(0)("pkngunit"))
+                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0)("pkngunit"))
+                                    pkngunit.Text = Trim(dtItem.Rows(0)("pkngunit"))
                                 End If
 
-                                If IsDBNull(dtHDeliveredBy3.Rows(0)("packsize")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("packsize")) = True Then
                                 Else
-                                    packsize.Text = Val(dtHDeliveredBy3.Rows(0)("packsize"))
+                                    packsize.Text = Val(dtItem.Rows(0)("packsize"))
                                 End If
-                                If IsDBNull(dtHDeliveredBy3.Rows(0)("wtpunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("wtpunit")) = True Then
                                 Else
-                                    wtpunit.Text = Val(dtHDeliveredBy3.Rows(0)("wtpunit"))
+                                    wtpunit.Text = Val(dtItem.Rows(0)("wtpunit"))
                                 End If
                                 Dim dblstax As Double = 0
-                                Dim dblcost As Double = 0
+                                Dim dblprice As Double = 0
                                 mQuery = "select * from icitemrate a " _
                                         & "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " " _
                                         & "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value), "'", "''") & "' "
-                                Dim dtHDeliveredBy7 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                                Dim dtRate As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
 
-                                If dtHDeliveredBy7.Rows.Count <= 0 Then
+                                If dtRate.Rows.Count <= 0 Then
                                 Else
-                                    If IsDBNull(dtHDeliveredBy7.Rows(0)("whprice")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("whprice")) = True Then
                                     Else
-                                        dblcost = Val(dtHDeliveredBy7.Rows(0)("whprice"))
+                                        dblprice = Val(dtRate.Rows(0)("whprice"))
                                     End If
 
-                                    If IsDBNull(dtHDeliveredBy7.Rows(0)("staxpct")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("staxpct")) = True Then
                                     Else
-                                        dblstax = Val(dtHDeliveredBy7.Rows(0)("staxpct"))
+                                        dblstax = Val(dtRate.Rows(0)("staxpct"))
                                     End If
                                 End If
                                 DataGridView1.CurrentRow.Cells("staxpct").Value = dblstax
-                                DataGridView1.CurrentRow.Cells("rate").Value = dblcost
+                                DataGridView1.CurrentRow.Cells("rate").Value = dblprice
 
 
                             End If
@@ -375,18 +375,18 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 & "where (a.iscancel is null or a.iscancel<=0) " _
                                 & "and (a.inactive is null or a.inactive<=0) " _
                                 & "and a.refitemcode='" & Replace(DataGridView1.CurrentRow.Cells("refitemcode").Value & "", "'", "''") & "' "
-                        Dim dtHDeliveredBy5 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                        Dim dtItem As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                         txtMessage.Text = " "
                         DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
 
-                        If dtHDeliveredBy5.Rows.Count <= 0 Then
+                        If dtItem.Rows.Count <= 0 Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 DataGridView1.CurrentCell.Selected = True
                                 Beep()
                             End If
                         Else
-                            If IsDBNull(dtHDeliveredBy5.Rows(0)("refitemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0)("refitemcode")) = True Then
                                 If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                     txtMessage.Text = "Invalid Code, please enter a valid one!"
                                     DataGridView1.CurrentCell.Selected = True
@@ -396,55 +396,55 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 ' itemcode is cleared and then refilled from the matched item
                                 ' before the rate query, which reads this cell.
                                 DataGridView1.CurrentRow.Cells("itemcode").Value = ""
-                                If IsDBNull(dtHDeliveredBy5.Rows(0)("itemcode")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("itemcode")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dtHDeliveredBy5.Rows(0)("itemcode"))
+                                    DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dtItem.Rows(0)("itemcode"))
                                 End If
 
                                 DataGridView1.CurrentRow.Cells("itemdesc").Value = ""
-                                If IsDBNull(dtHDeliveredBy5.Rows(0)("itemdesc")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("itemdesc")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtHDeliveredBy5.Rows(0)("itemdesc"))
+                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtItem.Rows(0)("itemdesc"))
                                 End If
 
-                                If IsDBNull(dtHDeliveredBy5.Rows(0)("pkngunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("pkngunit")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtHDeliveredBy5.Rows(0)("pkngunit"))
-                                    pkngunit.Text = Trim(dtHDeliveredBy5.Rows(0)("pkngunit"))
+                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0)("pkngunit"))
+                                    pkngunit.Text = Trim(dtItem.Rows(0)("pkngunit"))
                                 End If
 
-                                If IsDBNull(dtHDeliveredBy5.Rows(0)("packsize")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("packsize")) = True Then
                                 Else
-                                    packsize.Text = Val(dtHDeliveredBy5.Rows(0)("packsize"))
+                                    packsize.Text = Val(dtItem.Rows(0)("packsize"))
                                 End If
-                                If IsDBNull(dtHDeliveredBy5.Rows(0)("wtpunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("wtpunit")) = True Then
                                 Else
-                                    wtpunit.Text = Val(dtHDeliveredBy5.Rows(0)("wtpunit"))
+                                    wtpunit.Text = Val(dtItem.Rows(0)("wtpunit"))
                                 End If
 
                                 Dim dblstax As Double = 0
-                                Dim dblcost As Double = 0
+                                Dim dblprice As Double = 0
                                 ' Order matters: this reads the itemcode cell filled just above,
                                 ' so the rate and tax follow the item matched by refitemcode.
                                 mQuery = "select * from icitemrate a " _
                                         & "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " " _
                                         & "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value), "'", "''") & "' "
-                                Dim dtHDeliveredBy8 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                                Dim dtRate As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
 
-                                If dtHDeliveredBy8.Rows.Count <= 0 Then
+                                If dtRate.Rows.Count <= 0 Then
                                 Else
-                                    If IsDBNull(dtHDeliveredBy8.Rows(0)("whprice")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("whprice")) = True Then
                                     Else
-                                        dblcost = Val(dtHDeliveredBy8.Rows(0)("whprice"))
+                                        dblprice = Val(dtRate.Rows(0)("whprice"))
                                     End If
 
-                                    If IsDBNull(dtHDeliveredBy8.Rows(0)("staxpct")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("staxpct")) = True Then
                                     Else
-                                        dblstax = Val(dtHDeliveredBy8.Rows(0)("staxpct"))
+                                        dblstax = Val(dtRate.Rows(0)("staxpct"))
                                     End If
                                 End If
                                 DataGridView1.CurrentRow.Cells("staxpct").Value = dblstax
-                                DataGridView1.CurrentRow.Cells("rate").Value = dblcost
+                                DataGridView1.CurrentRow.Cells("rate").Value = dblprice
 
                             End If
                         End If
@@ -475,18 +475,18 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 & "where (a.iscancel is null or a.iscancel<=0) " _
                                 & "and (a.inactive is null or a.inactive<=0) " _
                                 & "and a.refitemcode='" & Replace(DataGridView1.CurrentRow.Cells("refitemcode").Value & "", "'", "''") & "' "
-                        Dim dtHDeliveredBy4 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                        Dim dtItem As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                         txtMessage.Text = " "
                         DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
 
-                        If dtHDeliveredBy4.Rows.Count <= 0 Then
+                        If dtItem.Rows.Count <= 0 Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 DataGridView1.CurrentCell.Selected = True
                                 Beep()
                             End If
                         Else
-                            If IsDBNull(dtHDeliveredBy4.Rows(0)("refitemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0)("refitemcode")) = True Then
                                 If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                     txtMessage.Text = "Invalid Code, please enter a valid one!"
                                     DataGridView1.CurrentCell.Selected = True
@@ -494,53 +494,53 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 End If
                             Else
                                 DataGridView1.CurrentRow.Cells("itemcode").Value = ""
-                                If IsDBNull(dtHDeliveredBy4.Rows(0)("itemcode")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("itemcode")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dtHDeliveredBy4.Rows(0)("itemcode"))
+                                    DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dtItem.Rows(0)("itemcode"))
                                 End If
 
                                 DataGridView1.CurrentRow.Cells("itemdesc").Value = ""
-                                If IsDBNull(dtHDeliveredBy4.Rows(0)("itemdesc")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("itemdesc")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtHDeliveredBy4.Rows(0)("itemdesc"))
+                                    DataGridView1.CurrentRow.Cells("itemdesc").Value = Trim(dtItem.Rows(0)("itemdesc"))
                                 End If
 
-                                If IsDBNull(dtHDeliveredBy4.Rows(0)("pkngunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("pkngunit")) = True Then
                                 Else
-                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtHDeliveredBy4.Rows(0)("pkngunit"))
-                                    pkngunit.Text = Trim(dtHDeliveredBy4.Rows(0)("pkngunit"))
+                                    DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0)("pkngunit"))
+                                    pkngunit.Text = Trim(dtItem.Rows(0)("pkngunit"))
                                 End If
 
-                                If IsDBNull(dtHDeliveredBy4.Rows(0)("packsize")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("packsize")) = True Then
                                 Else
-                                    packsize.Text = Val(dtHDeliveredBy4.Rows(0)("packsize"))
+                                    packsize.Text = Val(dtItem.Rows(0)("packsize"))
                                 End If
-                                If IsDBNull(dtHDeliveredBy4.Rows(0)("wtpunit")) = True Then
+                                If IsDBNull(dtItem.Rows(0)("wtpunit")) = True Then
                                 Else
-                                    wtpunit.Text = Val(dtHDeliveredBy4.Rows(0)("wtpunit"))
+                                    wtpunit.Text = Val(dtItem.Rows(0)("wtpunit"))
                                 End If
 
                                 Dim dblstax As Double = 0
-                                Dim dblcost As Double = 0
+                                Dim dblprice As Double = 0
                                 mQuery = "select * from icitemrate a " _
                                         & "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " " _
                                         & "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value), "'", "''") & "' "
-                                Dim dtHDeliveredBy6 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                                Dim dtRate As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
 
-                                If dtHDeliveredBy6.Rows.Count <= 0 Then
+                                If dtRate.Rows.Count <= 0 Then
                                 Else
-                                    If IsDBNull(dtHDeliveredBy6.Rows(0)("whprice")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("whprice")) = True Then
                                     Else
-                                        dblcost = Val(dtHDeliveredBy6.Rows(0)("whprice"))
+                                        dblprice = Val(dtRate.Rows(0)("whprice"))
                                     End If
 
-                                    If IsDBNull(dtHDeliveredBy6.Rows(0)("staxpct")) = True Then
+                                    If IsDBNull(dtRate.Rows(0)("staxpct")) = True Then
                                     Else
-                                        dblstax = Val(dtHDeliveredBy6.Rows(0)("staxpct"))
+                                        dblstax = Val(dtRate.Rows(0)("staxpct"))
                                     End If
                                 End If
                                 DataGridView1.CurrentRow.Cells("staxpct").Value = dblstax
-                                DataGridView1.CurrentRow.Cells("rate").Value = dblcost
+                                DataGridView1.CurrentRow.Cells("rate").Value = dblprice
 
                             End If
                         End If
@@ -568,16 +568,16 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                                 & "where (iscancel is null or iscancel<=0) " _
                                 & "and pctrcode=" & Val(DataGridView1.CurrentRow.Cells("pctrcode").Value) & " "
 
-                    Dim dtHDeliveredBy9 As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
+                    Dim dtPctr As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                     mErrMessage = " "
-                    If dtHDeliveredBy9.Rows.Count <= 0 Then
+                    If dtPctr.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("pctrcode").Value)) > 0 Then
                             mErrMessage = "Invalid Code, please enter a valid one!"
                             DataGridView1.CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dtHDeliveredBy9.Rows(0)("pctrcode")) = True Then
+                        If IsDBNull(dtPctr.Rows(0)("pctrcode")) = True Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("pctrcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 mErrMessage = "Invalid Code, please enter a valid one!"
                                 DataGridView1.CurrentCell.Selected = True
@@ -587,7 +587,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                         Else
                             ' The description is written as empty text when it is null in the
                             ' table.
-                            DataGridView1.CurrentRow.Cells("pctrdesc").Value = IIf(IsDBNull(dtHDeliveredBy9.Rows(0)("pctrdesc")) = True, "", dtHDeliveredBy9.Rows(0)("pctrdesc"))
+                            DataGridView1.CurrentRow.Cells("pctrdesc").Value = IIf(IsDBNull(dtPctr.Rows(0)("pctrdesc")) = True, "", dtPctr.Rows(0)("pctrdesc"))
                         End If
                     End If
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "QTY" Then

@@ -16,54 +16,49 @@ Module WebDBFunctions
     ''' </summary>
     Function ExecSQLWeb(ByVal m_url) As String
 
-        Dim sss As String
-        Dim sPost As String
-        Dim postData As String
-        Dim iii As Integer
+        Dim reply As String
+        Dim sUrl As String
+        Dim iSendErr As Integer
         Dim webRequest As Net.HttpWebRequest
 
         If Len(Trim$(sPref_webservice)) <= 0 Then Return ""
 
         sDBFErr = 0
         sDBFErrMsg = ""
-        postData = ""
         ' For example, "svc", "app" and "run?id=5" give "svc/app/run?id=5".
-        postData = sPref_webservice & "/" & SWebProjPath & "/" & m_url
+        sUrl = sPref_webservice & "/" & SWebProjPath & "/" & m_url
 
 
         '  initialization
-        sss = ""
-        sPost = ""
-        iii = 0
+        reply = ""
+        iSendErr = 0
 
-        'Encoding the post data should technically not be neccessary in this case but it's good practice.
-        sPost = System.Web.HttpUtility.UrlEncode($"TEST")
         'Defining request to be used.
-        Dim postData2 As String = ""
+        Dim sBody As String = ""
 
         Dim requestWriter As IO.StreamWriter = Nothing
 
         'Defining use of proper method(POST), content-length(0) and content type.
         '//This is important
-        webRequest = Net.HttpWebRequest.Create(postData)
+        webRequest = Net.HttpWebRequest.Create(sUrl)
         'Setting method incase not defined above.
         webRequest.Method = "POST"
         'Setting content length
-        webRequest.ContentLength = Encoding.UTF8.GetByteCount(postData2)
+        webRequest.ContentLength = Encoding.UTF8.GetByteCount(sBody)
         'Setting content type.
         webRequest.ContentType = "application/x-www-form-urlencoded"
 
 
-        sss = "Query Executed Successfully!"
+        reply = "Query Executed Successfully!"
 
         Try
-            ' A failure here is counted in iii and returned as text instead of being thrown.
+            ' A failure here is counted in iSendErr and returned as text instead of being thrown.
             requestWriter = New IO.StreamWriter(webRequest.GetRequestStream)
 
-            requestWriter.Write(postData2)
+            requestWriter.Write(sBody)
         Catch ex As Exception
-            iii = iii + 1
-            sss = ex.Message
+            iSendErr = iSendErr + 1
+            reply = ex.Message
         End Try
         ' Keeps the form responsive while the request is in flight.
         Application.DoEvents()
@@ -73,20 +68,20 @@ Module WebDBFunctions
 
 
         'Sending Web Request.
-        If iii <= 0 Then
+        If iSendErr <= 0 Then
 
             ' Get response  
             Dim response As Net.HttpWebResponse = webRequest.GetResponse()
             Using reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream())
                 'Reading completion from post request.
-                sss = reader.ReadToEnd()
+                reply = reader.ReadToEnd()
 
                 reader.Close()
             End Using
 
         End If
 
-        Return sss
+        Return reply
 
     End Function
 
@@ -98,14 +93,13 @@ Module WebDBFunctions
     Function GetDataWeb(ByVal m_url) As DataTable
 
         Dim dTable As DataTable = New DataTable
-        Dim sPost As String
         Dim reply As String
         Dim repString As String
         Dim requestWriter As IO.StreamWriter
-        Dim iii As Integer
+        Dim iSendErr As Integer
         Dim webRequest As Net.HttpWebRequest
-        Dim responseText As String
-        Dim postData As String
+        Dim sBody As String
+        Dim sUrl As String
         Dim dset As DataSet
         Dim sr As System.IO.StringReader
 
@@ -113,26 +107,22 @@ Module WebDBFunctions
 
         sDBFErr = 0
         sDBFErrMsg = ""
-        postData = ""
-        postData = sPref_webservice & "/" & SWebProjPath & "/" & m_url
+        sUrl = sPref_webservice & "/" & SWebProjPath & "/" & m_url
 
 
         '  initialization
-        sPost = ""
-        iii = 0
+        iSendErr = 0
 
-        'Encoding the post data should technically not be neccessary in this case but it's good practice.
-        sPost = System.Web.HttpUtility.UrlEncode($"TEST")
         'Defining request to be used.
-        responseText = ""
+        sBody = ""
         requestWriter = Nothing
         'Defining use of proper method(POST), content-length(0) and content type.
         '//This is important
-        webRequest = Net.HttpWebRequest.Create(postData)
+        webRequest = Net.HttpWebRequest.Create(sUrl)
         'Setting method incase not defined above.
         webRequest.Method = "POST"
         'Setting content length
-        webRequest.ContentLength = Encoding.UTF8.GetByteCount(responseText)
+        webRequest.ContentLength = Encoding.UTF8.GetByteCount(sBody)
         'Setting content type.
         webRequest.ContentType = "application/x-www-form-urlencoded"
 
@@ -146,20 +136,20 @@ Module WebDBFunctions
             requestWriter = New IO.StreamWriter(webRequest.GetRequestStream)
 
             ' Writing post data.
-            requestWriter.Write(responseText)
+            requestWriter.Write(sBody)
 
 
         Catch ex As Exception
 
-            iii = iii + 1
+            iSendErr = iSendErr + 1
             reply = ex.Message
         End Try
         Application.DoEvents()
         ' A request that could not be sent is reported as such, not parsed as a reply.
-        If iii > 0 Then sDBFErr = 1 : sDBFErrMsg = reply : Return dTable
+        If iSendErr > 0 Then sDBFErr = 1 : sDBFErrMsg = reply : Return dTable
 
         'Sending Web Request.
-        If iii <= 0 Then
+        If iSendErr <= 0 Then
 
             requestWriter.Close()
             ' Get response  
