@@ -12,7 +12,7 @@ Partial Public Class OEUpdtSLS_DXB
         Dim HtmlContent As String
         Dim slsdt1 As DataTable
         Dim slsdt2 As DataTable
-        Dim MEnterpriseAddress As String = ""
+        Dim MEnterpriseName As String = ""
         Dim MEnterpriseAddress1 As String = ""
         Dim MEnterpriseAddress2 As String = ""
         Dim MEnterprisePhone As String = ""
@@ -31,7 +31,7 @@ Partial Public Class OEUpdtSLS_DXB
         mQuery = "Select * from adbranches where brancode=" & Val(brancode.Text) & " "
         slsdt1 = getdata(dsnCompType, dsnCompStr, mQuery)
         If slsdt1.Rows.Count > 0 Then
-            MEnterpriseAddress = Trim(IIf(IsDBNull(slsdt1.Rows(0)("brandesc")) = True, "", slsdt1.Rows(0)("brandesc")))
+            MEnterpriseName = Trim(IIf(IsDBNull(slsdt1.Rows(0)("brandesc")) = True, "", slsdt1.Rows(0)("brandesc")))
             MEnterpriseAddress1 = Trim(IIf(IsDBNull(slsdt1.Rows(0)("Address")) = True, "", slsdt1.Rows(0)("Address")))
             MEnterpriseAddress2 = Trim(IIf(IsDBNull(slsdt1.Rows(0)("city")) = True, "", slsdt1.Rows(0)("city")))
             MEnterprisePhone = Trim(IIf(IsDBNull(slsdt1.Rows(0)("telno")) = True, "", slsdt1.Rows(0)("telno")))
@@ -98,7 +98,7 @@ Partial Public Class OEUpdtSLS_DXB
         builder.Append("</div>")
 
         builder.Append("<div class='column'>")
-        builder.Append("<span style='font-size:20px;font-weight:bold;align:center;text-align:center;'>" & MEnterpriseAddress & "</span><br>")
+        builder.Append("<span style='font-size:20px;font-weight:bold;align:center;text-align:center;'>" & MEnterpriseName & "</span><br>")
         builder.Append("<span style='font-size:10px;font-weight:bold;align:center;text-align:center;'>Address: " & MEnterpriseAddress1 & "</span><br>")
         builder.Append("<span style='font-size:10px;font-weight:bold;align:center;text-align:center;'>Contact No. " & MEnterprisePhone & "</span><br>")
         builder.Append("<span style='font-size:10px;font-weight:bold;align:center;text-align:center;'>Tax Registration Number " & MEnterpriseTaxNo & "</span><br>")
@@ -420,7 +420,7 @@ Partial Public Class OEUpdtSLS_DXB
                 builder.Append("</td>")
 
                 Dim strImage As String
-                Dim strDisplayTitle As String
+                Dim strImageFile As String
                 Dim strItemImage As String
                 Dim MItemPictCode As String
 
@@ -431,11 +431,11 @@ Partial Public Class OEUpdtSLS_DXB
                 MItemPictCode = Replace(MItemPictCode, vbCrLf, "")
                 ' Spaces, slashes and CR/LF pairs are stripped before building the file name. For
                 ' example, "AB 12/3" becomes "items_AB123.jpg".
-                strDisplayTitle = "items_" & Trim(MItemPictCode) & ".jpg"
+                strImageFile = "items_" & Trim(MItemPictCode) & ".jpg"
                 ' The item picture is referenced by URL under WebModule.MWeb_URL_Items, unlike the
                 ' header logo, which is embedded. Whoever renders the HTML must be able to reach
                 ' that URL for it to show.
-                strItemImage = WebModule.MWeb_URL_Items & strDisplayTitle
+                strItemImage = WebModule.MWeb_URL_Items & strImageFile
 
                 strImage = ""
 

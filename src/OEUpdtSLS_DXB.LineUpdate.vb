@@ -211,7 +211,7 @@ Partial Public Class OEUpdtSLS_DXB
                                 ' zero tax, overwriting what the row held. Only the first matching
                                 ' row is used, its whprice becomes the rate, and icitemrate is not
                                 ' suffixed with sYearTag.
-                                Dim mstotal As Double = 0, mprice As Double = 0
+                                Dim mStaxPct As Double = 0, mprice As Double = 0
                                 mQuery = "select * from icitemrate a "
                                 mQuery &= "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " "
                                 mQuery &= "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells.Item("itemcode").Value), "'", "''") & "' "
@@ -224,10 +224,10 @@ Partial Public Class OEUpdtSLS_DXB
                                     End If
                                     If IsDBNull(DTp.Rows(0).Item("staxpct")) = True Then
                                     Else
-                                        mstotal = Val(DTp.Rows(0).Item("staxpct"))
+                                        mStaxPct = Val(DTp.Rows(0).Item("staxpct"))
                                     End If
                                 End If
-                                DataGridView1.CurrentRow.Cells("staxpct").Value = mstotal
+                                DataGridView1.CurrentRow.Cells("staxpct").Value = mStaxPct
                                 DataGridView1.CurrentRow.Cells("rate").Value = mprice
                             End If
                         End If
@@ -299,7 +299,7 @@ Partial Public Class OEUpdtSLS_DXB
                                 Else
                                     wtpunit.Text = Val(dtItems.Rows(0).Item("wtpunit"))
                                 End If
-                                Dim mstotal As Double = 0, mprice As Double = 0
+                                Dim mStaxPct As Double = 0, mprice As Double = 0
                                 mQuery = "select * from icitemrate a "
                                 mQuery &= "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " "
                                 mQuery &= "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells.Item("itemcode").Value), "'", "''") & "' "
@@ -312,10 +312,10 @@ Partial Public Class OEUpdtSLS_DXB
                                     End If
                                     If IsDBNull(DTp.Rows(0).Item("staxpct")) = True Then
                                     Else
-                                        mstotal = Val(DTp.Rows(0).Item("staxpct"))
+                                        mStaxPct = Val(DTp.Rows(0).Item("staxpct"))
                                     End If
                                 End If
-                                DataGridView1.CurrentRow.Cells("staxpct").Value = mstotal
+                                DataGridView1.CurrentRow.Cells("staxpct").Value = mStaxPct
                                 DataGridView1.CurrentRow.Cells("rate").Value = mprice
                             End If
                         End If
@@ -387,7 +387,7 @@ Partial Public Class OEUpdtSLS_DXB
                                 Else
                                     wtpunit.Text = Val(dt.Rows(0).Item("wtpunit"))
                                 End If
-                                Dim mstotal As Double = 0, mprice As Double = 0
+                                Dim mStaxPct As Double = 0, mprice As Double = 0
                                 ' This lookup must follow the write to itemcode above, because the
                                 ' price is found by itemcode, not by refitemcode. If the matched
                                 ' item has no itemcode, the cell stays empty and the lookup uses
@@ -404,10 +404,10 @@ Partial Public Class OEUpdtSLS_DXB
                                     End If
                                     If IsDBNull(DTp.Rows(0).Item("staxpct")) = True Then
                                     Else
-                                        mstotal = Val(DTp.Rows(0).Item("staxpct"))
+                                        mStaxPct = Val(DTp.Rows(0).Item("staxpct"))
                                     End If
                                 End If
-                                DataGridView1.CurrentRow.Cells("staxpct").Value = mstotal
+                                DataGridView1.CurrentRow.Cells("staxpct").Value = mStaxPct
                                 DataGridView1.CurrentRow.Cells("rate").Value = mprice
                             End If
                         End If
@@ -475,7 +475,7 @@ Partial Public Class OEUpdtSLS_DXB
                                 Else
                                     wtpunit.Text = Val(dt.Rows(0).Item("wtpunit"))
                                 End If
-                                Dim mstotal As Double = 0, mprice As Double = 0
+                                Dim mStaxPct As Double = 0, mprice As Double = 0
                                 mQuery = "select * from icitemrate a "
                                 mQuery &= "where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " "
                                 mQuery &= "and a.itemcode='" & Replace(Trim(DataGridView1.CurrentRow.Cells.Item("itemcode").Value), "'", "''") & "' "
@@ -488,10 +488,10 @@ Partial Public Class OEUpdtSLS_DXB
                                     End If
                                     If IsDBNull(DTp.Rows(0).Item("staxpct")) = True Then
                                     Else
-                                        mstotal = Val(DTp.Rows(0).Item("staxpct"))
+                                        mStaxPct = Val(DTp.Rows(0).Item("staxpct"))
                                     End If
                                 End If
-                                DataGridView1.CurrentRow.Cells("staxpct").Value = mstotal
+                                DataGridView1.CurrentRow.Cells("staxpct").Value = mStaxPct
                                 DataGridView1.CurrentRow.Cells("rate").Value = mprice
                             End If
                         End If
@@ -555,9 +555,9 @@ Partial Public Class OEUpdtSLS_DXB
                     mPackSize = Val(packsize.Text)
                     mWtperUnit = Val(wtpunit.Text)
                     Dim mTypeC As Integer, mTypeP As Integer
-                    Dim mBeforeDotC As Decimal, mBeforeDotP As Decimal
+                    Dim mQtyP As Decimal, mQtyC As Decimal
                     Dim mAfterDot As Decimal, mAfterDotQty As Decimal
-                    mAfterDotQty = calcDiv(Convert.ToDouble(mWtperUnit), Convert.ToDouble(mPackSize))
+                    mAfterDotQty = calcDiv(mWtperUnit, mPackSize)
                     ' Units are matched after Trim and UCase, so "sqm " and "SQM" behave alike.
                     ' Any other unit leaves the working values at zero, so qtyc and qtyp are both
                     ' written as 0 whatever qty holds.
@@ -568,36 +568,36 @@ Partial Public Class OEUpdtSLS_DXB
                             ' floating noise. A quotient of 6.9996 becomes 7.000, giving 7 cartons
                             ' and 0 pieces instead of 6 cartons plus almost a full carton of
                             ' pieces.
-                            mBeforeDotP = Math.Round(calcDiv(Convert.ToDouble(mAfterDot), Convert.ToDouble(mWtperUnit)), 3)
+                            mQtyC = Math.Round(calcDiv(mAfterDot, mWtperUnit), 3)
                             ' Int floors rather than truncates. A negative count of -2.5 cartons
                             ' therefore splits into -3 cartons and a positive remainder of 0.5
                             ' carton.
-                            mBeforeDotC = mBeforeDotP - Int(mBeforeDotP)
-                            mBeforeDotC = Math.Round(mBeforeDotC * mPackSize, 3)
-                            mBeforeDotP = Int(mBeforeDotP)
+                            mQtyP = mQtyC - Int(mQtyC)
+                            mQtyP = Math.Round(mQtyP * mPackSize, 3)
+                            mQtyC = Int(mQtyC)
                         Case "PCS" 'OK
                             ' PCS and SET put the whole quantity into qtyp and leave qtyc at 0.
                             mAfterDot = 0
-                            mBeforeDotP = 0
-                            mBeforeDotC = mQty
+                            mQtyC = 0
+                            mQtyP = mQty
                         Case "SET" 'OK
                             mAfterDot = 0
-                            mBeforeDotP = 0
-                            mBeforeDotC = mQty
+                            mQtyC = 0
+                            mQtyP = mQty
                         Case "BOX" 'OK
                             mAfterDot = 0
                             ' The carton count is rounded to 3 decimals before the whole cartons
                             ' are split from the fractional rest.
-                            mBeforeDotP = Math.Round(calcDiv(Convert.ToDouble(mQty), Convert.ToDouble(mPackSize)), 3)
-                            mBeforeDotC = mBeforeDotP - Int(mBeforeDotP)
-                            mBeforeDotC = Math.Round(mBeforeDotC * mPackSize, 3)
-                            mBeforeDotP = Int(mBeforeDotP)
+                            mQtyC = Math.Round(calcDiv(mQty, mPackSize), 3)
+                            mQtyP = mQtyC - Int(mQtyC)
+                            mQtyP = Math.Round(mQtyP * mPackSize, 3)
+                            mQtyC = Int(mQtyC)
                     End Select
                     ' Convert.ToInt32 on a Decimal rounds to the nearest integer, with halves
-                    ' going to even; it does not truncate. mBeforeDotP is already whole, but a
+                    ' going to even; it does not truncate. mQtyC is already whole, but a
                     ' remainder of 3.6 pieces is stored in qtyp as 4, and 2.5 as 2.
-                    mTypeC = Convert.ToInt32(mBeforeDotP)
-                    mTypeP = Convert.ToInt32(mBeforeDotC)
+                    mTypeC = Convert.ToInt32(mQtyC)
+                    mTypeP = Convert.ToInt32(mQtyP)
                     DataGridView1.CurrentRow.Cells.Item("qtyc").Value = mTypeC
                     DataGridView1.CurrentRow.Cells.Item("qtyp").Value = mTypeP
                     DataGridView1.CurrentRow.Cells("amount").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("qty").Value) * Val(DataGridView1.CurrentRow.Cells("rate").Value), 2)
@@ -618,7 +618,7 @@ Partial Public Class OEUpdtSLS_DXB
                     mWtperUnit = Val(wtpunit.Text)
                     Dim mBeforeDotP As Decimal, mBeforeDotC As Decimal
                     Dim mAfterDot As Decimal, mAfterDotQty As Decimal
-                    mAfterDotQty = calcDiv(Convert.ToDouble(mWtperUnit), Convert.ToDouble(mPackSize))
+                    mAfterDotQty = calcDiv(mWtperUnit, mPackSize)
                     Select Case UCase(mPkngUnit)
                         Case "SQM"
                             ' For SQM, qtyp is scaled by mAfterDotQty (the calcDiv of wtpunit by
@@ -656,7 +656,7 @@ Partial Public Class OEUpdtSLS_DXB
                     mWtperUnit = Val(wtpunit.Text)
                     Dim mBeforeDotP As Decimal, mBeforeDotC As Decimal
                     Dim mAfterDot As Decimal, mAfterDotQty As Decimal
-                    mAfterDotQty = calcDiv(Convert.ToDouble(mWtperUnit), Convert.ToDouble(mPackSize))
+                    mAfterDotQty = calcDiv(mWtperUnit, mPackSize)
                     Select Case UCase(mPkngUnit)
                         Case "SQM"
                             ' Same rebuild as the QTYC branch, so either column can be edited with

@@ -9,58 +9,58 @@ Partial Public Class OEUpdtSLS_DXB
         misErrors = VariantType.Empty
         '************************************
         Dim bRecExist As Boolean
-        Dim mvalacthead As String
+        Dim mBaseUnit As String
         Dim mbillcost As Double
-        Dim mdocno As String
+        Dim mInsertSql As String
         Dim mvchdate As Date
 
         Dim moption As VariantType
 
         If misErrors <= 0 And IsDBNull(vochdate.Value) Then
-            moption = MsgBox("Date not properly entered!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Date not properly entered!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Val(tamount.Text) = 0 Then
-            moption = MsgBox("Amount not exist, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Amount not exist, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And DataGridView1.Rows.Count <= 0 Then
-            moption = MsgBox("No Child Transactions exist, save will not process further", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("No Child Transactions exist, save will not process further", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(corrcode.Text)) <= 0 Then
-            moption = MsgBox("Invalid Party Code, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Party Code, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         ' The cartage, card, plumber, adjustment and commission 2 codes are required only when
         ' their amount is non-zero; Val treats an empty box as zero.
         If misErrors <= 0 And (Len(Trim(cartcode.Text)) <= 0 And Val(cartamnt.Text) <> 0) Then
-            moption = MsgBox("Invalid Cartage A/c Code, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Cartage A/c Code, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And (Len(Trim(cardcode.Text)) <= 0 And Val(cardchgs.Text) <> 0) Then
-            moption = MsgBox("Invalid Debit/Credit Card Code since Amount exist, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Debit/Credit Card Code since Amount exist, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And (Len(Trim(plumbcode.Text)) <= 0 And Val(plumbchgs.Text) <> 0) Then
-            moption = MsgBox("Invalid Plumber Code since Amount exist, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Plumber Code since Amount exist, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And (Len(Trim(adjcode.Text)) <= 0 And Val(adjamnt.Text) <> 0) Then
-            moption = MsgBox("Invalid Adjustment A/c Code, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Adjustment A/c Code, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And (Len(Trim(commcode2.Text)) <= 0 And Val(commamnt2.Text) <> 0) Then
-            moption = MsgBox("Invalid Commission 2 Code, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Commission 2 Code, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         ' Passes only when the trimmed number is 11 characters or longer.
         If misErrors <= 0 And Len(Trim(telno.Text)) < 11 Then
-            moption = MsgBox("Invalid Contact Number (should be of 11 digit mobile number atleast), Please correct!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Contact Number (should be of 11 digit mobile number atleast), Please correct!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(reference.Text)) <= 0 Then
-            moption = MsgBox("Invalid Reference, Document cannot be Saved!", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Reference, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
 
@@ -77,7 +77,7 @@ Partial Public Class OEUpdtSLS_DXB
 
         ' A False result from ChckPerd rejects the date, even though every field check has passed.
         If Not bRecExist Then
-            moption = MsgBox("Invalid Date", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, "WARNING")
+            moption = MsgBox("Invalid Date", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
 
@@ -141,7 +141,7 @@ Partial Public Class OEUpdtSLS_DXB
         If Len(Trim(mErrMessage)) <= 0 Then
             '*************************************
             mQuery = "Update glmast" & sYearTag & " Set "
-            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             ' Free-text fields have quotes removed rather than doubled, so stored text can differ
             ' from what was typed. Code fields go through SqlText and keep their quotes.
             mQuery = mQuery & "squoteno='" & Trim(Replace(squoteno.Text, "'", "")) & "',"
@@ -225,7 +225,7 @@ Partial Public Class OEUpdtSLS_DXB
         '*********************************************
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "Update addocstext" & sYearTag & " Set "
-            mQuery = mQuery & "docdate='" & Format(vochdate.Value, sdtqueryiso).ToString & "',"
+            mQuery = mQuery & "docdate='" & Format(vochdate.Value, sdtqueryiso) & "',"
             mQuery = mQuery & "termsncond='" & Trim(Replace(termsncond.Text, "'", "")) & "',"
 
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
@@ -259,9 +259,9 @@ Partial Public Class OEUpdtSLS_DXB
                 Return
             End If
 
-            mvalacthead = ""
+            mBaseUnit = ""
             mbillcost = 0
-            mdocno = ""
+            mInsertSql = ""
 
             If Len(Trim(mErrMessage)) <= 0 Then
                 Dim loopcntr As Integer
@@ -302,171 +302,171 @@ Partial Public Class OEUpdtSLS_DXB
                     ' The item master's pkngunit is written to the line's baseunit column, while
                     ' the grid's own unit goes to pkngunit.
                     mQuery = "select pkngunit from icitems" & sYearTag & " where itemcode='" & SqlText(mitem) & "' "
-                    mvalacthead = getitem(dsnCompType, dsnCompStr, mQuery)
+                    mBaseUnit = getitem(dsnCompType, dsnCompStr, mQuery)
 
                     mtranno = mtranno + 1
 
                     ' Every line's insert is appended to one string, ending with "; ", and the
                     ' string is run as a single batch further down. Each value appended below must
                     ' follow the column list in exactly this order.
-                    mdocno = mdocno & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
-                    mdocno = mdocno & "vochdate,locacode,itemcode,itemdesc,baseunit,pkngunit,"
-                    mdocno = mdocno & "qty,qtyc,qtyp,freeqty,rate,curramnt,exrate,amount,"
-                    mdocno = mdocno & "discpct,discamnt,staxpct,staxamnt,othramnt,"
-                    mdocno = mdocno & "amtbcomm2,commamnt2,netamnt,"
-                    mdocno = mdocno & "commpct,commamnt,qtydsp,"
-                    mdocno = mdocno & "stcktran,calccost,costqty,costrate,costamnt,"
-                    mdocno = mdocno & "drcrtype,drcrsign,drqty,dramount,crqty,cramount,"
-                    mdocno = mdocno & "pctrcode,pctrdesc,"
-                    mdocno = mdocno & "sign,consqty,balqty,"
-                    mdocno = mdocno & "trantype,iscancel) "
-                    mdocno = mdocno & "Values(" & Val(brancode.Text) & ",'" & SqlText(vochtype.Text) & "','" & SqlText(vochno.Text) & "'," & mtranno & ","
+                    mInsertSql = mInsertSql & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
+                    mInsertSql = mInsertSql & "vochdate,locacode,itemcode,itemdesc,baseunit,pkngunit,"
+                    mInsertSql = mInsertSql & "qty,qtyc,qtyp,freeqty,rate,curramnt,exrate,amount,"
+                    mInsertSql = mInsertSql & "discpct,discamnt,staxpct,staxamnt,othramnt,"
+                    mInsertSql = mInsertSql & "amtbcomm2,commamnt2,netamnt,"
+                    mInsertSql = mInsertSql & "commpct,commamnt,qtydsp,"
+                    mInsertSql = mInsertSql & "stcktran,calccost,costqty,costrate,costamnt,"
+                    mInsertSql = mInsertSql & "drcrtype,drcrsign,drqty,dramount,crqty,cramount,"
+                    mInsertSql = mInsertSql & "pctrcode,pctrdesc,"
+                    mInsertSql = mInsertSql & "sign,consqty,balqty,"
+                    mInsertSql = mInsertSql & "trantype,iscancel) "
+                    mInsertSql = mInsertSql & "Values(" & Val(brancode.Text) & ",'" & SqlText(vochtype.Text) & "','" & SqlText(vochno.Text) & "'," & mtranno & ","
 
-                    mdocno = mdocno & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
+                    mInsertSql = mInsertSql & "'" & Format(vochdate.Value, "yyyy-MM-dd") & "',"
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("locacode").Value) Then
                         ' A line with no location is written to location 1.
-                        mdocno = mdocno & "1,"
+                        mInsertSql = mInsertSql & "1,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("locacode").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("locacode").Value) & ","
                     End If
-                    mdocno = mdocno & "'" & SqlText(mitem) & "',"
+                    mInsertSql = mInsertSql & "'" & SqlText(mitem) & "',"
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("itemdesc").Value) Then
-                        mdocno = mdocno & "'',"
+                        mInsertSql = mInsertSql & "'',"
                     Else
-                        mdocno = mdocno & "'" & Trim(Replace(DataGridView1.Rows(loopcntr).Cells("itemdesc").Value, "'", "")) & "',"
+                        mInsertSql = mInsertSql & "'" & Trim(Replace(DataGridView1.Rows(loopcntr).Cells("itemdesc").Value, "'", "")) & "',"
                     End If
-                    mdocno = mdocno & "'" & SqlText(mvalacthead) & "',"
+                    mInsertSql = mInsertSql & "'" & SqlText(mBaseUnit) & "',"
 
-                    mdocno = mdocno & "'" & SqlText(DataGridView1.Rows(loopcntr).Cells("pkngunit").Value) & "',"
+                    mInsertSql = mInsertSql & "'" & SqlText(DataGridView1.Rows(loopcntr).Cells("pkngunit").Value) & "',"
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("qty").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
+                        mInsertSql = mInsertSql & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
                     End If
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("qtyc").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("qtyc").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("qtyc").Value) & ","
                     End If
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("qtyp").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("qtyp").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("qtyp").Value) & ","
                     End If
 
-                    mdocno = mdocno & "0,"
+                    mInsertSql = mInsertSql & "0,"
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("rate").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("rate").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("rate").Value) & ","
                     End If
-                    mdocno = mdocno & "0,"
-                    mdocno = mdocno & "0,"
+                    mInsertSql = mInsertSql & "0,"
+                    mInsertSql = mInsertSql & "0,"
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("amount").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("amount").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("amount").Value) & ","
                     End If
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("discpct").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("discpct").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("discpct").Value) & ","
                     End If
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("discamnt").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("discamnt").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("discamnt").Value) & ","
                     End If
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("staxpct").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("staxpct").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("staxpct").Value) & ","
                     End If
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("staxamnt").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("staxamnt").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("staxamnt").Value) & ","
                     End If
-                    mdocno = mdocno & "0,"
+                    mInsertSql = mInsertSql & "0,"
                     '********************
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("amtbcomm2").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("amtbcomm2").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("amtbcomm2").Value) & ","
                     End If
                     '********************
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("commamnt2").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("commamnt2").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("commamnt2").Value) & ","
                     End If
                     '********************
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) & ","
                     End If
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("commpct").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("commpct").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("commpct").Value) & ","
                     End If
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("commamnt").Value) Then
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("commamnt").Value) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("commamnt").Value) & ","
                     End If
-                    mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("qtydsp").Value) & ","
-                    mdocno = mdocno & "1,"
-                    mdocno = mdocno & "1,"
+                    mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("qtydsp").Value) & ","
+                    mInsertSql = mInsertSql & "1,"
+                    mInsertSql = mInsertSql & "1,"
                     '************************************************************************************************
                     '***********
-                    mdocno = mdocno & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
-                    mdocno = mdocno & "" & mbillcost & ","
-                    mdocno = mdocno & "" & Math.Round(Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) * mbillcost, 2) & ","
+                    mInsertSql = mInsertSql & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
+                    mInsertSql = mInsertSql & "" & mbillcost & ","
+                    mInsertSql = mInsertSql & "" & Math.Round(Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) * mbillcost, 2) & ","
                     '***********
                     If vochtype.Text = "SRT" Then
-                        mdocno = mdocno & "'D',1,"
-                        mdocno = mdocno & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) & ","
-                        mdocno = mdocno & "0,"
-                        mdocno = mdocno & "0,"
+                        mInsertSql = mInsertSql & "'D',1,"
+                        mInsertSql = mInsertSql & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) & ","
+                        mInsertSql = mInsertSql & "0,"
+                        mInsertSql = mInsertSql & "0,"
                     Else
-                        mdocno = mdocno & "'C',-1,"
-                        mdocno = mdocno & "0,"
-                        mdocno = mdocno & "0,"
-                        mdocno = mdocno & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
-                        mdocno = mdocno & "" & Val(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) & ","
+                        mInsertSql = mInsertSql & "'C',-1,"
+                        mInsertSql = mInsertSql & "0,"
+                        mInsertSql = mInsertSql & "0,"
+                        mInsertSql = mInsertSql & "" & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
+                        mInsertSql = mInsertSql & "" & Val(DataGridView1.Rows(loopcntr).Cells("netamnt").Value) & ","
                     End If
                     ' pctrcode 0, empty pctrdesc, then sign 0, consqty 0, and balqty equal to the
                     ' full quantity.
-                    mdocno = mdocno & "0,"
-                    mdocno = mdocno & "'',"
-                    mdocno = mdocno & "0,0," & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
-                    mdocno = mdocno & "'ITEMS',0); "
+                    mInsertSql = mInsertSql & "0,"
+                    mInsertSql = mInsertSql & "'',"
+                    mInsertSql = mInsertSql & "0,0," & Abs(Val(DataGridView1.Rows(loopcntr).Cells("qty").Value)) & ","
+                    mInsertSql = mInsertSql & "'ITEMS',0); "
                 Next
             End If
             If Len(Trim(mErrMessage)) <= 0 Then
 
                 ' When no grid row qualifies, the batch is empty and nothing is inserted, yet the
                 ' delete below still removes every earlier line of this document.
-                If Len(mdocno) > 0 Then
-                    Dim mSaveQuery As String = ""
-                    mSaveQuery = exec_sql(dsnCompType, dsnCompStr, mdocno)
+                If Len(mInsertSql) > 0 Then
+                    Dim mSaveErr As String = ""
+                    mSaveErr = exec_sql(dsnCompType, dsnCompStr, mInsertSql)
                     ' A non-empty result means the batch failed: the cancelled lines are set back
                     ' to active, the error and the whole batch text are shown, and the save stops
                     ' before the delete below.
-                    If Len(Trim(mSaveQuery)) > 0 Then
+                    If Len(Trim(mSaveErr)) > 0 Then
                         mQuery = "update ictran" & sYearTag & " set iscancel=0 "
                         mQuery = mQuery & "Where brancode=" & Val(brancode.Text) & " and  vochtype='" & SqlText(vochtype.Text) & "' and vochno='" & SqlText(vochno.Text) & "' "
                         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
@@ -474,7 +474,7 @@ Partial Public Class OEUpdtSLS_DXB
                             MsgBox(mQuery & " - " & mErrMessage)
                             Return
                         Else
-                            MsgBox(mSaveQuery & " - " & mdocno)
+                            MsgBox(mSaveErr & " - " & mInsertSql)
                             Return
                         End If
                     End If

@@ -48,14 +48,14 @@ Partial Public Class OEUpdtSLS_IXVOTIA
         Next dr
 
         Dim mCommRateDist As Double = Val(commamnt2.Text)
-        Dim vGNetAmnt1 As Double = CommModule.Calc_Divide(mCommRateDist, Val(tamtbcomm2.Text))
+        Dim vCommRatio As Double = CommModule.Calc_Divide(mCommRateDist, Val(tamtbcomm2.Text))
 
         Dim dr3 As Integer = 0
         For dr3 = 0 To (DataGridView1.Rows.Count - 1)
             If Val(commamnt2.Text) <= 0 Then
                 DataGridView1.Rows(dr3).Cells("commamnt2").Value = 0
             Else
-                Dim mCommamnt2 As Double = Math.Round(Val(DataGridView1.Rows(dr3).Cells("amtbcomm2").Value) * vGNetAmnt1, 0)
+                Dim mCommamnt2 As Double = Math.Round(Val(DataGridView1.Rows(dr3).Cells("amtbcomm2").Value) * vCommRatio, 0)
                 If mCommamnt2 > mCommRateDist Then
                     mCommamnt2 = mCommRateDist
                 End If
@@ -220,7 +220,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "Update glmast" & sYearTag & " Set "
-            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString() & "',"
+            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "squoteno='" & Trim(Replace(squoteno.Text, "'", "")) & "',"
             mQuery = mQuery & "corrcode='" & QuoteSqlText(corrcode.Text) & "',"
             mQuery = mQuery & "corrdesc='" & Trim(Replace(corrdesc.Text, "'", "")) & "',"
@@ -333,7 +333,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                 iStr = iStr + "sign,consqty,balqty,"
                 iStr = iStr + "trantype,iscancel) "
                 iStr = iStr + "Values(" & Val(brancode.Text) & ",@p0,@p1," & mtranno & ","
-                iStr = iStr + "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString() & "',"
+                iStr = iStr + "'" & Format(vochdate.Value, "yyyy-MM-dd") & "',"
 
                 If IsDBNull(DataGridView1.Rows(dr).Cells("locacode").Value) Then
                     iStr = iStr + "1,"
