@@ -11,7 +11,7 @@ Public Class FindCPV
         Dim iKeyCode As Keys = CType(msg.WParam.ToInt32(), System.Windows.Forms.Keys)
         Select Case iKeyCode
             Case Keys.Enter
-                Select Case Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Select Case Me.ActiveControl.GetType.Name.Trim.ToUpper
                     Case "TextBox".ToUpper
                         SendKeys.Send("{tab}")
                         Return True

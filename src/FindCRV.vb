@@ -13,7 +13,7 @@ Public Class FindCRV
         ' instead of pressing a default button.
         Select Case msg.WParam.ToInt32
             Case Keys.Enter
-                Select Case Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Select Case Me.ActiveControl.GetType.Name.Trim.ToUpper
                     Case "TextBox".ToUpper
                         SendKeys.Send("{tab}")
                         Return True

@@ -14,11 +14,11 @@ Public Class FindCSL
     ''' other control, such as the grid or a button, gets normal Enter handling.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        Dim nxtkey As System.Windows.Forms.Keys = CType(msg.WParam.ToInt32, System.Windows.Forms.Keys)
-        Select Case nxtkey
+        Dim iKeyCode As System.Windows.Forms.Keys = CType(msg.WParam.ToInt32, System.Windows.Forms.Keys)
+        Select Case iKeyCode
             Case Windows.Forms.Keys.Enter
-                Dim nxtcontrol As String = Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
-                Select Case nxtcontrol
+                Dim sTypeName As String = Me.ActiveControl.GetType.Name.Trim.ToUpper
+                Select Case sTypeName
                     Case "TextBox".ToUpper
                         Windows.Forms.SendKeys.Send("{tab}")
                         Return (True)

@@ -29,7 +29,7 @@ Public Class FindIC
         Dim iKeyCode As Keys = msg.WParam.ToInt32
         Select Case iKeyCode
             Case Keys.Enter
-                Select Case Me.ActiveControl.GetType.Name.Trim().ToString.ToUpper
+                Select Case Me.ActiveControl.GetType.Name.Trim().ToUpper
                     Case "TextBox".ToUpper
                         SendKeys.Send("{tab}") : Return True
                     Case "ComboBox".ToUpper

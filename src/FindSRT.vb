@@ -23,7 +23,7 @@ Public Class FindSRT
         Select Case sKeycode
 
             Case Keys.Enter
-                sTypeName = Me.ActiveControl.GetType().Name.Trim.ToString.ToUpper
+                sTypeName = Me.ActiveControl.GetType().Name.Trim.ToUpper
                 If sTypeName = "TextBox".ToUpper Then
                     SendKeys.Send("{tab}")
                     Return True

@@ -11,11 +11,11 @@ Public Class FindUnInvoiced
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         ' WParam holds only the key code without modifiers, so Shift+Enter is also turned into
         ' Tab.
-        Dim WParam As Keys = CType(msg.WParam.ToInt32, Keys)
+        Dim iKeyCode As Keys = CType(msg.WParam.ToInt32, Keys)
 
-        Select Case WParam
+        Select Case iKeyCode
             Case Keys.Enter
-                Select Case Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Select Case Me.ActiveControl.GetType.Name.Trim.ToUpper
                     Case "TextBox".ToUpper
                         SendKeys.Send("{tab}")
                         Return True

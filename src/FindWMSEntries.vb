@@ -15,17 +15,17 @@ Public Class FindWMSEntries
         Dim keyPressed As Keys = DirectCast(msg.WParam.ToInt32(), Keys)
         Select Case keyPressed
             Case Keys.Enter
-                Dim controlName As String
-                controlName = Me.ActiveControl.GetType().Name.Trim.ToString.ToUpper
-                If controlName = "TextBox".ToUpper Then
+                Dim sTypeName As String
+                sTypeName = Me.ActiveControl.GetType().Name.Trim.ToUpper
+                If sTypeName = "TextBox".ToUpper Then
                     SendKeys.Send("{tab}")
                     Return True
                 End If
-                If controlName = "ComboBox".ToUpper Then
+                If sTypeName = "ComboBox".ToUpper Then
                     SendKeys.Send("{tab}")
                     Return True
                 End If
-                If controlName = "DateTimePicker".ToUpper Then
+                If sTypeName = "DateTimePicker".ToUpper Then
                     SendKeys.Send("{tab}")
                     Return True
                 End If
@@ -78,7 +78,7 @@ Public Class FindWMSEntries
         mFindQuery = mFindQuery & "left join glaccts" & sYearTag & " c on c.acctcode=a.corrcode and c.brancode=a.brancode) "
         mFindQuery = mFindQuery & "left join icitems" & sYearTag & " d on d.itemcode=b.itemcode) "
         mFindQuery = mFindQuery & "left join icitembrands e on e.brandcode=d.brandcode) "
-        mFindQuery = "" & mFindQuery & "where a.vochtype='" & SqlText(vochtype.Text) & "' and a.brancode=" & Val(brancode.Text) & " "
+        mFindQuery = mFindQuery & "where a.vochtype='" & SqlText(vochtype.Text) & "' and a.brancode=" & Val(brancode.Text) & " "
 
         Dim RepFromDate As Date
         Dim RepToDate As Date
@@ -91,7 +91,7 @@ Public Class FindWMSEntries
         End If
 
         If Len(Trim(FindAcct.Text)) > 0 Then
-            mFindQuery = "" & mFindQuery & "and ( c.acctdesc like '%" & SqlText(Trim(FindAcct.Text)) & "%' or a.PrtyName like '%" & SqlText(Trim(FindAcct.Text)) & "%' ) "
+            mFindQuery = mFindQuery & "and ( c.acctdesc like '%" & SqlText(Trim(FindAcct.Text)) & "%' or a.PrtyName like '%" & SqlText(Trim(FindAcct.Text)) & "%' ) "
         End If
 
         If Len(Trim(findvoch.Text)) > 0 Then

@@ -71,7 +71,7 @@ Partial Public Class OEUpdtSLS_DXB
                 If AddMode = vbNull Then ' agr record available na ho to aik mukamal blank form khl jye
                     vochno.Text = "**NEW**"
                     ' The date is formatted to text and converted back into Value.
-                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT).ToString
+                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT)
                 End If
             Else
                 ' A blank voucher number skips the read, so the cleared fields stay.
@@ -91,7 +91,7 @@ Partial Public Class OEUpdtSLS_DXB
                         'sub controls py data be refresh karein yahn sy
                         isCancel.Visible = If(IsDBNull(dt.Rows(0).Item("iscancel")), False, IIf(dt.Rows(0).Item("iscancel") <= 0, False, True))
                         vochno.Text = IIf(IsDBNull(dt.Rows(0).Item("vochno")), "", dt.Rows(0).Item("vochno"))
-                        vochdate.Value = Format(dt.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
+                        vochdate.Value = Format(dt.Rows(0).Item("vochdate"), sDTDefaultFMT)
                         squoteno.Text = IIf(IsDBNull(dt.Rows(0).Item("squoteno")), "", dt.Rows(0).Item("squoteno"))
                         corrcode.Text = IIf(IsDBNull(dt.Rows(0).Item("corrcode")), "", dt.Rows(0).Item("corrcode"))
                         corrdesc.Text = IIf(IsDBNull(dt.Rows(0).Item("corrdesc")), "", dt.Rows(0).Item("corrdesc"))

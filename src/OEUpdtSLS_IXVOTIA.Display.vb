@@ -59,7 +59,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                     vochno.Text = "**NEW**"
                     ' The date goes through Format and CDate, so the control holds only what
                     ' sDTDefaultFMT keeps.
-                    vochdate.Value = CDate(Format(mCurrDate, sDTDefaultFMT).ToString)
+                    vochdate.Value = CDate(Format(mCurrDate, sDTDefaultFMT))
                 End If
             Else
                 ' A blank voucher number skips loading, and the controls keep their previous
@@ -79,7 +79,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
                         ' positive value shows the cancelled marker.
                         isCancel.Visible = If(IsDBNull(dtTemp.Rows(0).Item("iscancel")) = True, False, IIf(dtTemp.Rows(0).Item("iscancel") <= 0, False, True))
                         vochno.Text = IIf(IsDBNull(dtTemp.Rows(0).Item("vochno")) = True, "", dtTemp.Rows(0).Item("vochno"))
-                        vochdate.Value = CDate(Format(dtTemp.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString)
+                        vochdate.Value = CDate(Format(dtTemp.Rows(0).Item("vochdate"), sDTDefaultFMT))
                         squoteno.Text = IIf(IsDBNull(dtTemp.Rows(0).Item("squoteno")) = True, "", dtTemp.Rows(0).Item("squoteno"))
                         corrcode.Text = IIf(IsDBNull(dtTemp.Rows(0).Item("corrcode")) = True, "", dtTemp.Rows(0).Item("corrcode"))
                         corrdesc.Text = IIf(IsDBNull(dtTemp.Rows(0).Item("corrdesc")) = True, "", dtTemp.Rows(0).Item("corrdesc"))

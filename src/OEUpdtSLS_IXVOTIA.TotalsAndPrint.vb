@@ -283,7 +283,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
         TabControl1.SelectedTab = TabPage1
         If AddMode = vbEmpty Then
-            vochno.Text = "**NEW**" : CurRec = 0
+            vochno.Text = "**NEW**" : CurRec = vbEmpty
             vochdate.Value = Now
             ' vbNull is 1, which satisfies every "AddMode >= 1" check, so the handlers treat the
             ' form as editable.

@@ -130,12 +130,10 @@ Public Class ShowHTMLRpt
             Dim fs As FileStream = Nothing
             Try
                 Cursor = System.Windows.Forms.Cursors.WaitCursor
-                Dim builder = New StringBuilder()
                 ' The PDF parser takes neither keyword font sizes nor a unit on the border attribute.
-                Dim sr = New StringReader(Replace(Replace(WebBrowser1.DocumentText.ToString(), "font-size:x-small;", "font-size:8pt;"), "border='1px'", "border='1'"))
+                Dim sr = New StringReader(Replace(Replace(WebBrowser1.DocumentText, "font-size:x-small;", "font-size:8pt;"), "border='1px'", "border='1'"))
                 Dim pdfFile As String = saveDoc.FileName()
 
-                Dim sw As New StringWriter()
                 fs = New FileStream(pdfFile, FileMode.Create)
 
                 ' A4 page with margins left 10, right 10, top 100 and bottom 0 points.
