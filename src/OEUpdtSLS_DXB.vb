@@ -10,10 +10,6 @@ Partial Public Class OEUpdtSLS_DXB
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' Because these are WithEvents, Handles clauses attach when the field is assigned. Assigning a
-    ''' different control to a field moves those handlers to the new control.
-    ''' </summary>
     Friend WithEvents lblLine As System.Windows.Forms.Label
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Friend WithEvents txtMessage As System.Windows.Forms.ToolStripStatusLabel
@@ -167,10 +163,6 @@ Partial Public Class OEUpdtSLS_DXB
     Friend WithEvents Label16 As System.Windows.Forms.Label
     Friend WithEvents vatno As System.Windows.Forms.TextBox
 
-    ''' <summary>
-    ''' VariantType is an enumeration, so these fields hold its integer-backed values rather than
-    ''' true variants. Each starts as VariantType.Empty (0) until something assigns it.
-    ''' </summary>
     Private ActiInit As VariantType
     Private CurRec As VariantType
     Private AddMode As VariantType
@@ -178,61 +170,25 @@ Partial Public Class OEUpdtSLS_DXB
     Private mQuery As String
     Private MaxCode As VariantType
     Private CurrCode As VariantType
-    ''' <summary>
-    ''' mtranno starts at 0 until assigned.
-    ''' </summary>
     Private mtranno As Integer
-    ''' <summary>
-    ''' dtFindHelpData is Nothing until a DataTable is assigned, so reading it earlier throws
-    ''' NullReferenceException.
-    ''' </summary>
     Private dtFindHelpData As DataTable
     Private mFindQuery As String
     Private mFindCond As String
     Private mErrMessage As String
-    ''' <summary>
-    ''' A Date field starts as Date.MinValue, not today, until it is assigned.
-    ''' </summary>
     Private mCurrDate As Date
-    ''' <summary>
-    ''' These permission flags start as False and stay False until something sets them.
-    ''' </summary>
     Private AlowAdd As Boolean
     Private AlowEdt As Boolean
     Private AlowDel As Boolean
     Private AlowPrnt As Boolean
-    ''' <summary>
-    ''' smssetup1 starts as an empty string rather than Nothing, so string calls on it do not throw
-    ''' before it is loaded.
-    ''' </summary>
     Private smssetup1 As String = ""
-    ''' <summary>
-    ''' The default location code is held as a Double starting at 0. Comparing it with text values
-    ''' needs an explicit conversion.
-    ''' </summary>
     Private mlocacode_defa As Double = 0
-    ''' <summary>
-    ''' The BindingSource exists from construction, independent of InitializeComponent. Anything
-    ''' bound to it can be wired before the grids are filled.
-    ''' </summary>
     Private BSItems As New BindingSource
     Private AlowExport As Boolean
     Private AlowEmail As Boolean
-    ''' <summary>
-    ''' The table name is fixed as "RptTable" at construction. Code that looks the table up by name
-    ''' sees that name, not a variable's name.
-    ''' </summary>
     Private dtTable As New DataTable("RptTable")
-    ''' <summary>
-    ''' Dim at class level declares a Private field. Both edit counters start at 0.
-    ''' </summary>
     Dim MEditSaleRate As Integer = 0
     Dim MEditSaleDisc As Integer = 0
 
-    ''' <summary>
-    ''' InitializeComponent must run before any control field is read. Until it runs, every
-    ''' WithEvents field is Nothing and no Handles clause is attached.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -335,7 +291,7 @@ Partial Public Class OEUpdtSLS_DXB
     ''' <summary>
     ''' Saves the invoice's report as a .xls file, through the report window's XLS export.
     ''' </summary>
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         RefrPrnt(0)
         If dtTable.Rows.Count <= 0 Then Exit Sub
         Using objHTML As New ShowHTMLRpt
@@ -347,12 +303,7 @@ Partial Public Class OEUpdtSLS_DXB
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Try/Finally makes MyBase.Dispose run even if disposing the component container throws,
-        ' so the base form's handle and resources are still released.
         Try
-            ' components stays Nothing when no designer component needed a container. It is
-            ' touched only when disposing is True, because on the finalizer path other managed
-            ' objects may already be collected.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If

@@ -17,16 +17,10 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-            ' When disposing is False the call comes from the finalizer, so managed objects such
-            ' as the container must not be touched. components can be Nothing when the form holds
-            ' no non-visual components, hence the check.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
         Finally
-            ' The Finally makes sure base-class disposal always runs, even if disposing the
-            ' component container throws. That base disposal releases the window handle and child
-            ' controls.
             MyBase.Dispose(disposing)
         End Try
     End Sub
@@ -34,11 +28,6 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' Friend WithEvents lets Handles clauses in the other part of this partial class attach to
-    ''' these controls. Assigning a new object to one of these fields moves its Handles-wired
-    ''' handlers to the new object and detaches them from the old one.
-    ''' </summary>
     Friend WithEvents lblLine As System.Windows.Forms.Label
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Friend WithEvents txtMessage As System.Windows.Forms.ToolStripStatusLabel
@@ -198,48 +187,22 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     Dim AddMode, misErrors As VariantType
     Dim mQuery As String
     Dim MaxCode, CurrCode As VariantType
-    ''' <summary>
-    ''' This starts at 0 until assigned.
-    ''' </summary>
     Dim mtranno As Integer
     Private dtFindHelpData As DataTable
     Private mFindQuery As String
     Private mFindCond As String
     Private mErrMessage As String
-    ''' <summary>
-    ''' Until assigned, this holds the default Date value (1 January of year 1), not the current
-    ''' date.
-    ''' </summary>
     Private mCurrDate As Date
-    ''' <summary>
-    ''' Booleans start as False, so each of these permissions stays denied until it is set
-    ''' explicitly.
-    ''' </summary>
     Private AlowAdd, AlowEdt, AlowDel, AlowPrnt As Boolean
     Dim smssetup1 As String = ""
-    ''' <summary>
-    ''' This starts at 0 until assigned.
-    ''' </summary>
     Dim mlocacode_defa As Double = 0
-    ''' <summary>
-    ''' Field initializers run before the constructor body, so this BindingSource already exists
-    ''' when InitializeComponent executes.
-    ''' </summary>
     Dim BSItems As BindingSource = New BindingSource()
     '**************printing****************
     Private AlowExport, AlowEmail As Boolean
-    ''' <summary>
-    ''' This is also created at field initialization, so the report table exists, empty and named
-    ''' RptTable, before InitializeComponent or any load code runs.
-    ''' </summary>
     Private dtTable As New DataTable("RptTable")
     '**************************************
     Dim Mfbrposid As String = ""
 
-    ''' <summary>
-    ''' InitializeComponent must run before any control on the form is touched. Until it does, every
-    ''' WithEvents control field above is Nothing, and handlers wired with Handles cannot fire.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -306,7 +269,7 @@ Partial Public Class OEUpdtSLS_IXVOTIA
     ''' <summary>
     ''' Saves the invoice's report as a .xls file, through the report window's XLS export.
     ''' </summary>
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         RefrPrnt(0)
         If dtTable.Rows.Count <= 0 Then Exit Sub
         Using objHTML As New ShowHTMLRpt
