@@ -339,7 +339,7 @@ Partial Public Class OEUpdtSLS_DXB
                     End If
                     mInsertSql = mInsertSql & "'" & SqlText(mBaseUnit) & "',"
 
-                    mInsertSql = mInsertSql & "'" & SqlText(DataGridView1.Rows(loopcntr).Cells("pkngunit").Value) & "',"
+                    mInsertSql = mInsertSql & "'" & QuoteSqlText(DataGridView1.Rows(loopcntr).Cells("pkngunit").Value) & "',"
 
                     If IsDBNull(DataGridView1.Rows(loopcntr).Cells("qty").Value) Then
                         mInsertSql = mInsertSql & "0,"
@@ -629,7 +629,7 @@ Partial Public Class OEUpdtSLS_DXB
     ''' Doubles single quotes so the value can sit inside a quoted SQL literal, e.g. it's becomes
     ''' it''s. Nothing gives an empty string.
     ''' </summary>
-    Private Shared Function SqlText(ByVal value As Object) As String
+    Private Shared Function QuoteSqlText(ByVal value As Object) As String
         Return Replace(Convert.ToString(value), "'", "''")
     End Function
 
