@@ -87,21 +87,21 @@ Inherits System.Windows.Forms.Form
 
         html.Append("<div class='row'>")
         html.Append("<div class='column'>")
-        Dim wImage As Image = My.Resources.h2oheader_transparent
+        Dim imgHeader As Image = My.Resources.h2oheader_transparent
         ' Both logos are written as base64 data URIs, so the page carries its own header images
         ' and needs no image files beside it when rendered.
-        Dim base641 As String = ImageHelper.ImageToBase64String(wImage, Imaging.ImageFormat.Png)
-        html.Append("<img style='vertical-align:center; height:80px; width:80x;object-fit: fill;' alt=""Embedded Image"" src=""data:image/png;base64," & base641 & """ />")
+        Dim sHeaderB64 As String = ImageHelper.ImageToBase64String(imgHeader, Imaging.ImageFormat.Png)
+        html.Append("<img style='vertical-align:center; height:80px; width:80x;object-fit: fill;' alt=""Embedded Image"" src=""data:image/png;base64," & sHeaderB64 & """ />")
         html.Append("</div>")
 
         html.Append("<div class='column'>")
-        Dim wImage1 As Image = My.Resources.h2obrandwinninglogo
-        Dim base64 As String = ImageHelper.ImageToBase64String(wImage1, Imaging.ImageFormat.Jpeg)
+        Dim imgLogo As Image = My.Resources.h2obrandwinninglogo
+        Dim sLogoB64 As String = ImageHelper.ImageToBase64String(imgLogo, Imaging.ImageFormat.Jpeg)
         ' Branch 7 shows only the first logo. The logo column is still written, empty, so the
         ' header keeps three columns.
         If Val(brancode.Text) = 7 Then
         Else
-            html.Append("<img style='vertical-align:center; height:80px; width:80x;object-fit: fill;' alt=""Embedded Image"" src=""data:image/png;base64," & base64 & """ />")
+            html.Append("<img style='vertical-align:center; height:80px; width:80x;object-fit: fill;' alt=""Embedded Image"" src=""data:image/png;base64," & sLogoB64 & """ />")
         End If
         html.Append("</div>")
 
@@ -367,19 +367,19 @@ Inherits System.Windows.Forms.Form
             html.Append(dtTable.Rows(j)("discamnt"))
             html.Append("</td>")
 
-            Dim mItemGSTTaxAmount As Double = 0
+            Dim mItemTaxable As Double = 0
 
             ' The taxable amount per line is gross less discount, e.g. 1,000 - 100 = 900.00. It is
             ' worked out here rather than read from the row, so it always follows amount and
             ' discamnt.
-            mItemGSTTaxAmount = Val(dtTable.Rows(j)("amount"))
-            mItemGSTTaxAmount = mItemGSTTaxAmount - Val(dtTable.Rows(j)("discamnt"))
+            mItemTaxable = Val(dtTable.Rows(j)("amount"))
+            mItemTaxable = mItemTaxable - Val(dtTable.Rows(j)("discamnt"))
 
             If Val(tstaxamnt.Text) <> 0 Then
                 html.Append("<td align='right' valign='top' >")
                 ' Only computed amounts are rounded and formatted with thousands separators here.
                 ' The stored fields in this row are written as they come from the table.
-                html.Append(Format(Math.Round(mItemGSTTaxAmount, 2), "#,##0.00"))
+                html.Append(Format(Math.Round(mItemTaxable, 2), "#,##0.00"))
                 html.Append("</td>")
                 html.Append("<td align='right' valign='top' >")
                 html.Append(dtTable.Rows(j)("staxpct"))
@@ -513,17 +513,17 @@ Inherits System.Windows.Forms.Form
         html.Append(Format(Math.Round(Val(tdiscamnt.Text), 2), "#,##0.00"))
         html.Append("</td>")
 
-        Dim mItemGSTTaxAmount1 As Double = 0
+        Dim mTotalTaxable As Double = 0
 
         ' The totals row applies the same gross-less-discount rule to the form totals. It matches
         ' the sum of the line taxable amounts only while tamount and tdiscamnt are the sums of the
         ' line fields.
-        mItemGSTTaxAmount1 = Val(tamount.Text)
-        mItemGSTTaxAmount1 = mItemGSTTaxAmount1 - Val(tdiscamnt.Text)
+        mTotalTaxable = Val(tamount.Text)
+        mTotalTaxable = mTotalTaxable - Val(tdiscamnt.Text)
 
         If Val(tstaxamnt.Text) <> 0 Then
             html.Append("<td align='right' valign='top' >")
-            html.Append(Format(Math.Round(mItemGSTTaxAmount1, 2), "#,##0.00"))
+            html.Append(Format(Math.Round(mTotalTaxable, 2), "#,##0.00"))
             html.Append("</td>")
 
             html.Append("<td align='right' valign='top' >")
